@@ -1,0 +1,41 @@
+Imports LorreNex
+
+Public Class clsBackup
+    Private mvarLatestBackupFile As String
+
+    Public ReadOnly Property LatestBackupFile() As String
+        Get
+            LatestBackupFile = mvarLatestBackupFile
+        End Get
+    End Property
+
+    Public Function BackupToZip(ByVal SourceFilesWithPaths As Collection, ByVal ZipFilename As String) As Boolean
+        Dim zz As New clsZip
+        Dim ctr As Integer
+        Dim RootFolder As String
+        ' After logging, Resume Next continues at the following statement, so one failing
+        ' AddSingleFile skips only that file.
+        On Error GoTo Err_BackupToZip
+        ' Exits with the default False and leaves LatestBackupFile unchanged.
+        If SourceFilesWithPaths.Count = 0 Then Exit Function
+        BackupToZip = False
+        RootFolder = clsShared.cFile.PathOnly(SourceFilesWithPaths.Item(1))
+        zz.Setup()
+        zz.ZipFilename = ZipFilename
+        For ctr = 1 To SourceFilesWithPaths.Count
+            zz.AddSingleFile(SourceFilesWithPaths.Item(ctr))
+        Next
+        ' A result of 0 means success. Only then is LatestBackupFile updated.
+        If zz.MakeZipFile() = 0 Then
+            BackupToZip = True
+            mvarLatestBackupFile = ZipFilename
+        Else
+            BackupToZip = False
+        End If
+        Exit Function
+Err_BackupToZip:
+        clsShared.cLog.AddAction(Err, Reflection.MethodInfo.GetCurrentMethod)
+        Resume Next
+    End Function
+
+End Class

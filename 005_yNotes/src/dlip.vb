@@ -1,0 +1,8 @@
+Imports System.IO.FileStream
+
+''' <summary>
+''' This module has no members, so it adds nothing to the yNotes namespace.
+''' </summary>
+Public Module dlip
+
+End Module
