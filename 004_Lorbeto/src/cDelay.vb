@@ -49,7 +49,7 @@ Public Class cDelay
     Static LastDoEvents As Single
     ' Timer counts seconds since midnight. The Static variable is shared by all callers and holds
     ' the earliest time the next DoEvents may run.
-    If Timer > LastDoEvents Then Application.DoEvents() : LastDoEvents = Timer + 0.3
+    If DateAndTime.Timer > LastDoEvents Then Application.DoEvents() : LastDoEvents = DateAndTime.Timer + 0.3
   End Sub
 
   Public Shared Sub DoEvents()

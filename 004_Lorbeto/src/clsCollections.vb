@@ -121,6 +121,13 @@ Public Class clsCollections
     End Try
   End Sub
 
+  ''' <summary>
+  ''' True when the collection holds an item under Key (keys ignore case).
+  ''' </summary>
+  Public Function KeyUsedS(ByVal col As Collection, ByVal Key As String) As Boolean
+    Return col.Contains(Key)
+  End Function
+
   Public Function GetKey(ByVal col As Collection, ByVal index As Integer) As String
     ' Reads a private field of Collection by reflection. If the runtime lacks that field, GetField
     ' returns Nothing and this throws. The index is 1-based, and ElementAt throws when it is out

@@ -285,7 +285,7 @@ Public Class clsProgress
 
         ' The stored time starts at 0, so the first call always draws. This check sits outside the
         ' Try, and a skipped call neither draws nor moves the window.
-        If ForceShow = False And (Timer < i) Then Exit Sub
+        If ForceShow = False And (DateAndTime.Timer < i) Then Exit Sub
 
         ' The window is restarted before drawing, so even a draw that fails delays the next
         ' unforced call.
@@ -304,7 +304,7 @@ Public Class clsProgress
             '    because the flickering is quite annoying, 200 milliseconds
             '    is smoother, but still not perfect.
             '--------------------------------------------------------------
-            i = Timer + 0.15
+            i = DateAndTime.Timer + 0.15
 
             '---------------------------------------------
             '  CALCULATE RATIO OF CURRENT TO MAX.

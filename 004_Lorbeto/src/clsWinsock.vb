@@ -5,6 +5,22 @@
 Imports System.ComponentModel
 
 Namespace Lorbeto
+''' <summary>
+''' Connection states, numbered as the VB6 Winsock control's.
+''' </summary>
+Public Enum eState
+    sckClosed = 0
+    sckOpen = 1
+    sckListening = 2
+    sckConnectionPending = 3
+    sckResolvingHost = 4
+    sckHostResolved = 5
+    sckConnecting = 6
+    sckConnected = 7
+    sckClosing = 8
+    sckError = 9
+End Enum
+
 Public Class clsWinsock
     Const TimerInitialMS As Integer = 500
     Const TimerMS As Integer = 30
@@ -264,7 +280,7 @@ Public Class clsWinsock
         TimerRead.Change(TimerInitialMS, -1)
     End Sub
 
-    Private Sub TimerRead_Tick()
+    Private Sub TimerRead_Tick(ByVal state As Object)
         'This will read the data in from the stream, and buffer it internally. When
         'when GetData is called later, it will return the data.
         If mvarState <> eState.sckOpen Then Exit Sub 'Should be irrelevant - we generally only call this if Not Busy

@@ -10,20 +10,20 @@ Module modSJ
     Public FalseStr As String = UCase(Convert.ToString(False))
     Public TrueStr As String = UCase(Convert.ToString(True))
     Public SEPCHAR As Char = System.IO.Path.DirectorySeparatorChar
-    Public cHelp As New clsHelp
-    Public cDelay As New clsDelay
-    Public cText As New clsText
-    Public cFile As New clsFile
     Public cLog As New clsLog
-    Public cWww As New clsWww
+    Public cHelp As New clsHelp(cLog)
+    Public cDelay As New clsDelay
+    Public cText As New clsText(cLog)
+    Public cFile As New clsFile(cLog)
+    Public cWww As New clsWww(cLog)
     Public cOS As New clsOSInfo
     Public cSubs As New clsSubs
     Public App As New clsApp
-    Public cInternet As New clsInternet
-    Public cHtml As New clsHtml
+    Public cInternet As New clsInternet(cLog)
+    Public cHtml As New clsHtml(cLog)
     Public cDateSubs As New clsDateFunctions
-    Public cCol As New clsCollections
-    Public cFileSel As New clsFileSel
+    Public cCol As New clsCollections(cLog)
+    Public cFileSel As New clsFileSel(cLog)
 
 End Module
 End Namespace
