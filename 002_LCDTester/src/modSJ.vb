@@ -4,6 +4,8 @@ Imports System.Windows.Forms.Application
 ''' cLog is declared first because most of the following instances receive it.
 ''' </summary>
 Module modSJ
+    Public DATAPATH As String = ""
+    Public SETTINGS_FILE As String = ""
     Public cLog As New Lorbeto.clsLog
     Public cSettings As New Lorbeto.clsSettings(cLog)
     Public cFile As New Lorbeto.clsFile(cLog)
