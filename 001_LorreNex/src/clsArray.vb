@@ -1,0 +1,5 @@
+''' <summary>
+''' clsShared makes one of these for its callers; nothing calls a member of it yet.
+''' </summary>
+Public Class clsArray
+End Class
