@@ -1,5 +1,6 @@
 ''' <summary>
-''' A new empty folder under the system's temp folder for one test.
+''' Helpers the tests share: a new folder, the program's own form parts by name, and xdotool for
+''' the dialogs and windows a test can't reach otherwise.
 ''' </summary>
 Friend Module TestFolder
     Function NewFolder() As String
@@ -7,4 +8,75 @@ Friend Module TestFolder
         IO.Directory.CreateDirectory(sFolder)
         Return sFolder
     End Function
+
+    ''' <summary>
+    ''' A designer part (control or menu item) of a form, or a private method's result.
+    ''' </summary>
+    Function Part(Of T)(ByVal Owner As Object, ByVal Name As String) As T
+        Return CType(Owner.GetType.GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(Owner), T)
+    End Function
+
+    Function CallPrivate(ByVal Owner As Object, ByVal Name As String, ParamArray Args() As Object) As Object
+        Return Owner.GetType.GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Owner, Args)
+    End Function
+
+    Function RunXdotool(ByVal Args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", Args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim sOut As String = p.StandardOutput.ReadToEnd
+        p.WaitForExit()
+        Return If(sOut.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(), "").Trim
+    End Function
+
+    ''' <summary>
+    ''' The first visible window whose title matches, waiting up to 30 seconds; "" if none shows.
+    ''' </summary>
+    Function WaitForWindow(ByVal TitlePattern As String) As String
+        For i As Integer = 1 To 60
+            Dim sWindow As String = RunXdotool("search --onlyvisible --name """ & TitlePattern & """")
+            If sWindow <> "" Then Return sWindow
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' Answers a modal dialog from another thread: when a window of that title shows, types the text
+    ''' (if any) and presses Return.
+    ''' </summary>
+    Function AnswerDialog(ByVal TitlePattern As String, ByVal Typed As String) As Threading.Tasks.Task
+        Return Threading.Tasks.Task.Run(
+            Sub()
+                Dim sWindow As String = WaitForWindow(TitlePattern)
+                If sWindow = "" Then Exit Sub
+                Threading.Thread.Sleep(500)
+                RunXdotool("windowfocus --sync " & sWindow)
+                If Typed IsNot Nothing Then RunXdotool("key ctrl+a BackSpace")
+                If Typed <> "" Then RunXdotool("type """ & Typed & """")
+                RunXdotool("key Return")
+            End Sub)
+    End Function
+End Module
+
+Friend Module ProgramRuns
+    ''' <summary>
+    ''' Starts a program of the test's folder under Mono from a copy in Folder, so the settings
+    ''' file a test puts there makes Folder the program's DATAPATH.
+    ''' </summary>
+    Function StartProgram(ByVal Exe As String, ByVal Folder As String) As Process
+        Dim sBin As String = AppDomain.CurrentDomain.BaseDirectory
+        For Each sFile As String In IO.Directory.GetFiles(sBin, "*.dll").Concat({IO.Path.Combine(sBin, Exe)})
+            IO.File.Copy(sFile, IO.Path.Combine(Folder, IO.Path.GetFileName(sFile)))
+        Next
+        Return Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(Folder, Exe) & """") With {.UseShellExecute = False})
+    End Function
+
+    ''' <summary>
+    ''' Clicks a menu (at X on the menu bar), then its item at ItemY below the bar.
+    ''' </summary>
+    Sub ClickMenu(ByVal Window As String, ByVal X As Integer, ByVal ItemY As Integer)
+        Threading.Thread.Sleep(1000)
+        RunXdotool("mousemove --window " & Window & " " & CStr(X) & " 12 click 1")
+        Threading.Thread.Sleep(1000)
+        RunXdotool("mousemove --window " & Window & " " & CStr(X + 15) & " " & CStr(ItemY) & " click 1")
+    End Sub
 End Module

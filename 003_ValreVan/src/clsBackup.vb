@@ -21,6 +21,7 @@ Public Class clsBackup
         BackupToZip = False
         RootFolder = clsShared.cFile.PathOnly(SourceFilesWithPaths.Item(1))
         zz.Setup()
+        zz.RootDirectory = RootFolder
         zz.ZipFilename = ZipFilename
         For ctr = 1 To SourceFilesWithPaths.Count
             zz.AddSingleFile(SourceFilesWithPaths.Item(ctr))

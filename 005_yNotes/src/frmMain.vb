@@ -34,8 +34,8 @@ Public Class frmMain
         ' If yNotes.ini sits beside the program, all data stays in that folder. Otherwise it goes
         ' to the local application folder. DATAPATH must be set before the log, settings and data
         ' paths are built from it.
-        If cFile.FileExists(IO.Path.Combine(App.Path, "yNotes.ini")) = True Then
-            DATAPATH = App.Path
+        If cFile.FileExists(IO.Path.Combine(LorreNex.clsShared.App.Path, "yNotes.ini")) = True Then
+            DATAPATH = LorreNex.clsShared.App.Path
         Else
             DATAPATH = cSpecialFolders.LocalAppFolderNoVersion
         End If
@@ -74,7 +74,7 @@ Public Class frmMain
         UpdateWindowTitle()
 
         ' Short pause so the splash stays visible before the notes open.
-        cDelay.Delay(0.5) 'make sure user can see logo :)
+        LorreNex.clsShared.cDelay.Delay(0.5) 'make sure user can see logo :)
         CreateAndShowAllNotes()
         fSplash.Hide()
         Application.DoEvents()
@@ -122,7 +122,7 @@ Public Class frmMain
         ' one-second delay gives the launched file time to start before End stops this process.
         If RunOnExit <> "" Then
             cFile.RunFile(RunOnExit)
-            cDelay.Delay(1)
+            LorreNex.clsShared.cDelay.Delay(1)
         End If
         End
     End Sub

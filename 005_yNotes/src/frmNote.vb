@@ -177,6 +177,7 @@ Public Class frmNote
     End Sub
 
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
+        FormToNote()
         RaiseEvent SaveEvent(cNote)
     End Sub
 
