@@ -1,6 +1,7 @@
 Imports Xunit
 
 Public Class LCDTesterTests
+    Inherits FormTests
 
     <Fact>
     Public Sub EachClickShowsTheNextColourThenWhiteAgain()

@@ -40,20 +40,35 @@ Friend Module TestFolder
     End Function
 
     ''' <summary>
-    ''' Answers a modal dialog from another thread: when a window of that title shows, types the text
-    ''' (if any) and presses Return.
+    ''' Answers modal dialogs from another thread, one step a pair of arguments: a title pattern to
+    ''' wait for, then the xdotool commands (split by " ; ", {w} standing for the window) sent once it shows; each
+    ''' window is waited out before the next step.
     ''' </summary>
-    Function AnswerDialog(ByVal TitlePattern As String, ByVal Typed As String) As Threading.Tasks.Task
+    Function AnswerDialogs(ParamArray Steps() As String) As Threading.Tasks.Task
         Return Threading.Tasks.Task.Run(
             Sub()
-                Dim sWindow As String = WaitForWindow(TitlePattern)
-                If sWindow = "" Then Exit Sub
-                Threading.Thread.Sleep(500)
-                RunXdotool("windowfocus --sync " & sWindow)
-                If Typed IsNot Nothing Then RunXdotool("key ctrl+a BackSpace")
-                If Typed <> "" Then RunXdotool("type """ & Typed & """")
-                RunXdotool("key Return")
+                For i As Integer = 0 To Steps.Length - 2 Step 2
+                    Dim sWindow As String = WaitForWindow(Steps(i))
+                    If sWindow = "" Then Exit Sub
+                    Threading.Thread.Sleep(700)
+                    RunXdotool("windowfocus --sync " & sWindow)
+                    For Each sCommand As String In Steps(i + 1).Split({" ; "}, StringSplitOptions.None)
+                        RunXdotool(sCommand.Replace("{w}", sWindow))
+                    Next
+                    For n As Integer = 1 To 20
+                        If RunXdotool("search --onlyvisible --name """ & Steps(i) & """") <> sWindow Then Exit For
+                        Threading.Thread.Sleep(250)
+                    Next
+                Next
             End Sub)
+    End Function
+
+    ''' <summary>
+    ''' Answers one dialog: replaces the focused box's text with Typed (unless Nothing), then Return.
+    ''' </summary>
+    Function AnswerDialog(ByVal TitlePattern As String, ByVal Typed As String) As Threading.Tasks.Task
+        If Typed Is Nothing Then Return AnswerDialogs(TitlePattern, "key Return")
+        Return AnswerDialogs(TitlePattern, "key ctrl+a BackSpace ; type """ & Typed & """ ; key Return")
     End Function
 End Module
 
@@ -80,3 +95,17 @@ Friend Module ProgramRuns
         RunXdotool("mousemove --window " & Window & " " & CStr(X + 15) & " " & CStr(ItemY) & " click 1")
     End Sub
 End Module
+
+''' <summary>
+''' A test class whose tests open forms: every form still open is disposed after each test, so no
+''' window of one test takes the keyboard or the notes of the next.
+''' </summary>
+Public MustInherit Class FormTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            f.Dispose()
+        Next
+    End Sub
+End Class

@@ -5,6 +5,7 @@ Imports Xunit
 ''' frmUpdater against the update-server stand-in, reached through the proxy settings.
 ''' </summary>
 Public Class UpdaterTests
+    Inherits FormTests
 
     Private Class UpdateRun
         Public WithEvents Updater As frmUpdater

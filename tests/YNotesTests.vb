@@ -3,15 +3,12 @@ Imports yNotes
 
 ''' <summary>
 ''' yNotes' jobs through its own forms, joined as frmMain joins them; dialogs are answered with
-''' xdotool. The notes live in the program's global cNotes, so each test starts it empty, with no note
-''' of another test open.
+''' xdotool. The notes live in the program's global cNotes, so each test starts it empty.
 ''' </summary>
 Public Class YNotesTests
+    Inherits FormTests
 
     Private Function NewMain() As frmMain
-        For Each Note As frmNote In Application.OpenForms.OfType(Of frmNote).ToList
-            Note.Dispose()
-        Next
         cNotes.Clear()
         DATA_FILE = IO.Path.Combine(NewFolder(), "Notes.xml")
         Return New frmMain

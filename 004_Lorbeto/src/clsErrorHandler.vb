@@ -5,7 +5,7 @@ Namespace Lorbeto
 ''' Gathers error messages as plain strings; Errors returns that same collection.
 ''' </summary>
 Public Class clsErrorHandler
-    Private colSJErrors As Collection
+    Private colSJErrors As New Collection
 
     Public Sub AddError(ByVal NewError As String)
         colSJErrors.Add(NewError)

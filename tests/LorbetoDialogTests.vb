@@ -1,0 +1,217 @@
+Imports Lorbeto
+Imports Xunit
+
+''' <summary>
+''' Lorbeto's dialogs and drawing classes through their public calls; modal dialogs are answered
+''' with xdotool.
+''' </summary>
+Public Class LorbetoDialogTests
+    Inherits FormTests
+
+    Private cLog As New clsLog
+
+    <Fact>
+    Public Sub DateIsPickedAndARangeEndingBeforeItsStartIsRefused()
+        Dim cGetDate As New clsGetDate(cLog, New clsDateSubs(cLog))
+        Dim Answer = AnswerDialog("^Pick a day$", Nothing)
+        Assert.Equal(#3/5/2024#, cGetDate.GetDate("Pick a day", #3/5/2024#))
+        Answer.Wait()
+
+        Answer = AnswerDialogs("^Enter the date", "key Return", "^Enter the date", "key Return", "^Lorbeto$", "key Return", "^Enter the date", "key Escape")
+        Assert.False(cGetDate.GetStartAndEndDate(#5/10/2024#, #5/1/2024#))
+        Answer.Wait()
+
+        Dim fRange As New frmDateRange(cLog, New clsDateSubs(cLog))
+        fRange.Show()
+        Part(Of ComboBox)(fRange, "cmbDates").SelectedIndex = 7
+        Assert.Equal(DateSerial(Now.Year - 1, 1, 1), CDate(Part(Of Label)(fRange, "lblFromDate").Text))
+        Assert.Equal(DateSerial(Now.Year - 1, 12, 31), CDate(Part(Of Label)(fRange, "lblToDate").Text))
+        Part(Of Button)(fRange, "cmdOk").PerformClick()
+        Assert.Equal(DialogResult.OK, fRange.DialogResult)
+    End Sub
+
+    <Fact>
+    Public Sub ColourChooserTakesSliderChangesAndDrawsTheSample()
+        Dim f As New Form
+        Dim uc As New ucColour
+        f.Controls.Add(uc)
+        f.Show()
+        uc.SetForeground(Color.Black, Color.Red, Color.White)
+        Assert.Equal(Color.Red.ToArgb, uc.NewColour.ToArgb)
+        Dim Changed As Color
+        AddHandler uc.ChangedColour, Sub(c) Changed = c
+        Part(Of HScrollBar)(uc, "HSGreen").Value = 255
+        Assert.Equal(Color.Yellow.ToArgb, Changed.ToArgb)
+        Assert.Equal(Color.Yellow.ToArgb, uc.NewColour.ToArgb)
+        Dim Sample As Bitmap = CType(Part(Of PictureBox)(uc, "PicSample").Image, Bitmap)
+        Assert.Equal(Color.White.ToArgb, Sample.GetPixel(1, 1).ToArgb)
+        Assert.Empty(uc.Errors)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProgressBarAndPictureBoxDraw()
+        Dim f As New Form
+        Dim pic As New PictureBox With {.Width = 200, .Height = 20}
+        f.Controls.Add(pic)
+        f.Show()
+        Dim cProgress As New clsProgress
+        cProgress.ShowProgressPercentForced(pic, 25, 100, Color.Black, Color.Blue)
+        Dim Bar As Bitmap = CType(pic.BackgroundImage, Bitmap)
+        Assert.Equal(Color.Blue.ToArgb, Bar.GetPixel(2, 2).ToArgb)
+        Assert.NotEqual(Color.Blue.ToArgb, Bar.GetPixel(190, 2).ToArgb)
+
+        Dim cPic As New clsPicBox(pic, Color.White)
+        cPic.Line(0, 0, 50, 10, Color.Red, True)
+        cPic.CurrentX = 100 : cPic.CurrentY = 0
+        cPic.Print("Hi")
+        Assert.True(cPic.CurrentY > 0)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReportAndTextArePrintedToPages()
+        Dim f As New frmPrinterOutput
+        For i As Integer = 1 To 80
+            f.AddParagraph("Paragraph " & CStr(i) & " of the report.")
+        Next
+        f.SetHeader("Report")
+        Dim Doc As Printing.PrintDocument = Part(Of Printing.PrintDocument)(f, "m_PrintDocument")
+        Dim Preview As New Printing.PreviewPrintController
+        Doc.PrintController = Preview
+        Doc.Print()
+        Assert.True(Preview.GetPreviewPageInfo.Length > 1)
+
+        Dim Plain As New Printing.PrintDocument With {.PrintController = New Printing.PreviewPrintController}
+        Dim PlainPages As Integer = 0
+        AddHandler Plain.PrintPage, Sub(s, e) PlainPages += 1
+        Call New clsPrint().PrintText(Plain, String.Join(" ", Enumerable.Repeat("word", 4000)))
+        Assert.True(PlainPages > 1)
+    End Sub
+
+    <Fact>
+    Public Sub FileIsChosenInTheFileDialog()
+        Dim sFolder As String = NewFolder()
+        Dim sFile As String = IO.Path.Combine(sFolder, "pick.txt")
+        IO.File.WriteAllText(sFile, "x")
+        Dim Answer = AnswerDialog("^Choose one$", sFile)
+        Assert.Equal(sFile, New clsFileSel(cLog).GetFile(sFolder, "pick.txt", "Choose one", "*.txt"))
+        Answer.Wait()
+    End Sub
+
+    <Fact>
+    Public Sub ErrorReportIsPostedToTheServer()
+        Dim sFolder As String = NewFolder()
+        Dim Server As Net.Sockets.TcpListener = UpdateServer.Start(sFolder, 0)
+        Dim OldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CType(Server.LocalEndpoint, Net.IPEndPoint).Port)
+        Try
+            ' The report window's buttons are clicked on its own thread; the message boxes they open
+            ' (no email address, then "submitted") are answered with xdotool.
+            Dim Answer = AnswerDialogs("^Lorbeto$", "key Return", "^Lorbeto$", "key Return")
+            Dim Driver = Threading.Tasks.Task.Run(
+                Sub()
+                    WaitForWindow("^Error Report$")
+                    Dim f As frmShowError = Application.OpenForms.OfType(Of frmShowError).Single
+                    f.BeginInvoke(Sub()
+                                      Part(Of Button)(f, "cmdSubmit").PerformClick()
+                                      Part(Of Button)(f, "cmdExit").PerformClick()
+                                  End Sub)
+                End Sub)
+            Call New clsShowError(cLog).ShowErr(New InvalidOperationException("Boom"), Reflection.MethodBase.GetCurrentMethod)
+            Driver.Wait()
+            Answer.Wait()
+        Finally
+            Net.WebRequest.DefaultWebProxy = OldProxy
+            Server.Stop()
+        End Try
+        Dim sReport As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "BugReport2.php"))
+        Assert.Contains("Token=Lorbeto", sReport)
+        Assert.Contains("Boom", sReport)
+
+        Dim cErrors As New clsErrorHandler
+        cErrors.AddError("first")
+        Assert.Equal("first", cErrors.Errors(1))
+    End Sub
+
+    <Fact>
+    Public Sub FindRaisesTheTermButNotAnEmptyOne()
+        Dim f As New frmFind(cLog)
+        Dim Found As New List(Of String)
+        AddHandler f.DoFind, Sub(s, Sensitive) Found.Add(s & "/" & CStr(Sensitive))
+        f.Show()
+        Part(Of Button)(f, "cmdFind").PerformClick()
+        Part(Of ComboBox)(f, "cmbFind").Text = "milk"
+        Part(Of CheckBox)(f, "chkCaseSensitive").Checked = True
+        Part(Of Button)(f, "cmdFind").PerformClick()
+        Assert.Equal({"milk/True"}, Found.ToArray)
+        f.ResetControls(True, True)
+        Assert.False(Part(Of ComboBox)(f, "cmbReplace").Visible)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PasswordIsTypedAndAMismatchedConfirmationKeepsTheDialogOpen()
+        Dim Remember, Cancelled As Boolean
+        Dim Answer = AnswerDialog("^Password Required$", "s3cret")
+        Assert.Equal("s3cret", New clsPassword(cLog).GetPassword("", "Enter it", False, Remember, Cancelled))
+        Answer.Wait()
+        Assert.False(Cancelled)
+
+        Dim f As New frmPassword(False, "New password", True)
+        f.Show()
+        Part(Of TextBox)(f, "txtPW").Text = "one"
+        Part(Of TextBox)(f, "txtConfirmPwd").Text = "two"
+        Answer = AnswerDialog("^Lorbeto$", Nothing)
+        Part(Of Button)(f, "cmdOK").PerformClick()
+        Answer.Wait()
+        Assert.True(f.Visible)
+        Part(Of TextBox)(f, "txtConfirmPwd").Text = "one"
+        Part(Of Button)(f, "cmdOK").PerformClick()
+        Assert.False(f.Visible)
+        Assert.Equal("one", f.Password)
+    End Sub
+
+    <Fact>
+    Public Sub CustomMessageBoxGivesTheCallersAnswers()
+        Dim f As New frmMsgBoxCustom(DialogResult.Yes, DialogResult.No, "Keep", "Discard", "Changes not saved", "Keep them?", "Unsaved")
+        Dim Answer = AnswerDialog("^Unsaved$", Nothing)
+        Assert.Equal(DialogResult.No, f.ShowDialog())
+        Answer.Wait()
+    End Sub
+
+    <Fact>
+    Public Sub BackupIsChosenOnlyOnceSelectedAndConfirmed()
+        Dim sFolder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "Mon.zip"), "zip")
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "notes.txt"), "txt")
+        Dim f As New frmRestoreBackup(sFolder, cLog)
+        f.Show()
+        Dim List As ListBox = Part(Of ListBox)(f, "ListBox1")
+        Assert.Equal(1, List.Items.Count)
+        Dim Answer = AnswerDialog("^Lorbeto$", Nothing)
+        Part(Of Button)(f, "Button1").PerformClick()
+        Answer.Wait()
+        Assert.Equal("", f.FileToRestore)
+        List.SelectedIndex = 0
+        Answer = AnswerDialog("^Lorbeto$", Nothing)
+        Part(Of Button)(f, "Button1").PerformClick()
+        Answer.Wait()
+        Assert.Equal(IO.Path.Combine(sFolder, "Mon.zip"), f.FileToRestore)
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+    End Sub
+
+    <Fact>
+    Public Sub SplashShowsTheDefaultPictureAndStatus()
+        Dim f As New frmSplash("Prog", "Does things", "Maker")
+        f.Show()
+        Assert.NotNull(f.Picture1.BackgroundImage)
+        Assert.Equal("Prog", Part(Of Label)(f, "lblApp").Text)
+        Assert.EndsWith("Maker", f.lblCopyright.Text)
+        f.UpdateSplash("Loading")
+        Assert.Equal("Loading", f.lblStatus.Text)
+        f.DoHide()
+        Assert.False(f.Visible)
+    End Sub
+
+End Class
