@@ -160,6 +160,7 @@ Public Class clsWinsock
                     RaiseEvent ReadProgress(ReadBytes)
                 End If
             Loop Until ReadBytes = 0 OrElse Now > MaxReadTime
+            If TotalBytesRead > 0 Then RaiseEvent DataArrival(TotalBytesRead)
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod())
         End Try
