@@ -40,6 +40,9 @@ Public Class UpdaterTests
             IO.File.WriteAllText(IO.Path.Combine(sFolder, "Prog_current.txt"), "1.3.0.0" & vbLf & "http://www.vendor.example/ProgUpd.exe" & vbLf & "Fixes")
             Assert.True(CheckAgainst(Port, Run))
             Assert.Equal("Prog 1.3.0.0", Run.NewVersion)
+            IO.File.WriteAllText(IO.Path.Combine(sFolder, "Prog_details.txt"), "Line one" & vbLf & "Line two")
+            CallPrivate(Run.Updater, "cmdShowDetail_Click", Nothing, EventArgs.Empty)
+            Assert.Equal("Line one" & vbCrLf & "Line two", Part(Of TextBox)(Run.Updater, "txtDetails").Text)
 
             IO.File.WriteAllText(IO.Path.Combine(sFolder, "Prog_current.txt"), "1.2.0.0" & vbLf & "http://www.vendor.example/ProgUpd.exe")
             Assert.False(CheckAgainst(Port, Run))
