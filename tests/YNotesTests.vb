@@ -30,7 +30,7 @@ Public Class YNotesTests
     Public Sub NewNotesAreSavedOnceEachAndListed()
         Dim Main As frmMain = NewMain()
         Dim Note As frmNote = NewNoteFrom(Part(Of ToolStripMenuItem)(Main, "NewNoteToolStripMenuItem"))
-        Part(Of TextBox)(Note, "txtMain").Text = "Buy milk & <bread>"
+        Part(Of TextBox)(Note, "txtMain").Text = "Buy milk" & vbLf & "& <bread>"
         Part(Of ToolStripMenuItem)(Note, "SaveToolStripMenuItem").PerformClick()
         Part(Of ToolStripMenuItem)(Note, "SaveToolStripMenuItem").PerformClick()
         Dim Second As frmNote = NewNoteFrom(Part(Of ToolStripMenuItem)(Note, "NewNoteToolStripMenuItem"))
@@ -38,7 +38,7 @@ Public Class YNotesTests
 
         Dim Items As clsItems = Saved()
         Assert.Equal(2, Items.Count)
-        Assert.Equal("Buy milk & <bread>", Items.ItemByIndex(1).DescText)
+        Assert.Equal("Buy milk" & vbLf & "& <bread>", Items.ItemByIndex(1).DescText)
         Assert.NotEqual(Items.ItemByIndex(1).ID, Items.ItemByIndex(2).ID)
         Dim List As ListView = Part(Of ListView)(Main, "ListView1")
         Assert.Equal(2, List.Items.Count)
@@ -65,6 +65,10 @@ Public Class YNotesTests
         CallPrivate(Main, "ListView1_MouseDoubleClick", List, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
         Assert.True(Note.Visible)
         Assert.False(Other.Visible)
+        ' Shown again, the note still saves its edits.
+        Part(Of TextBox)(Note, "txtMain").Text = "edited text"
+        Part(Of Button)(Note, "Button1").PerformClick()
+        Assert.Equal("edited text", Saved().ItemByIndex(1).DescText)
     End Sub
 
     <Fact>
@@ -80,12 +84,17 @@ Public Class YNotesTests
         Assert.Equal(1, Saved().Count)
         Assert.Equal("kept", Saved().ItemByIndex(1).DescText)
         Assert.Equal(1, Part(Of ListView)(Main, "ListView1").Items.Count)
+        Part(Of ToolStripMenuItem)(Main, "ShowToolStripMenuItem").PerformClick()
+        Assert.False(Application.OpenForms.Cast(Of Form).Contains(Note))
+        Assert.True(Kept.Visible)
     End Sub
 
     <Fact>
     Public Sub TitleChangesButAnEmptyEntryKeepsIt()
         Dim Main As frmMain = NewMain()
         Dim Note As frmNote = NewNoteFrom(Part(Of ToolStripMenuItem)(Main, "NewNoteToolStripMenuItem"))
+        ' A right-click on the title is for the note's menu, not the Windows-only drag.
+        CallPrivate(Note, "lblTitle_MouseDown", Part(Of Label)(Note, "lblTitle"), New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
         Dim Answer = AnswerDialog("^Enter a title", "Shopping")
         Part(Of ToolStripMenuItem)(Note, "ChangeTitleToolStripMenuItem").PerformClick()
         Answer.Wait()
@@ -116,6 +125,14 @@ Public Class YNotesTests
         Item.Height = 60
         Item.Height = 40
         Assert.Equal(60, Item.FullHeight)
+
+        ' Each note is saved at its expanded height, whether collapsed or not.
+        Dim Resized As New clsItem
+        Resized.Height = 300
+        cNotes.AddItem(Resized)
+        cNotes.AddItem(Item)
+        cNotes.SaveDB(DATA_FILE)
+        Assert.Equal({300, 60}, Saved().Cast(Of clsItem).Select(Function(i) i.Height).ToArray)
     End Sub
 
     <Fact>

@@ -21,8 +21,8 @@ Public Class clsItem
     Public mvarHeight As Integer
     Public Width As Integer
 
-    ' This is the height of the item when it's expanded. For when an item is collapsed, place value in mvarHeight
-    ' 16/4/10 No longer needed, but keeps for saving old documents.
+    ' This is the height of the item when it's expanded, kept while it is collapsed (mvarHeight 50
+    ' or less); DataAsXML saves it for a collapsed item.
     Private mvarFullHeight As Integer
 
     ' ******** An easier way to remember these publically
@@ -75,8 +75,8 @@ Public Class clsItem
 
             sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Left, Long), "<LEFT>", "</LEFT>"))
             sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Top, Long), "<TOP>", "</TOP>"))
-            ' HEIGHT is written from FullHeight, not from the current Height.
-            sb.Append(vbTab & cHtml.EncloseInt(CType(Me.FullHeight, Long), "<HEIGHT>", "</HEIGHT>"))
+            ' HEIGHT is the expanded height: the current Height, or FullHeight when collapsed.
+            sb.Append(vbTab & cHtml.EncloseInt(CType(If(Me.Height > 50, Me.Height, Me.FullHeight), Long), "<HEIGHT>", "</HEIGHT>"))
             sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Width, Long), "<WIDTH>", "</WIDTH>"))
 
             sb.AppendLine(vbTab & CloseTag)

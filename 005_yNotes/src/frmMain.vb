@@ -259,8 +259,8 @@ ErrHandle:
     End Sub
 
     ''' <summary>
-    ''' Each handler added here is removed in CloseNoteForm. Any new event wired here needs a
-    ''' matching RemoveHandler there.
+    ''' Each handler added here is removed in DeleteNote, as a closed note is only hidden and may
+    ''' be shown again. Any new event wired here needs a matching RemoveHandler there.
     ''' </summary>
     Private Sub ShowNewNote(ByRef fNote As frmNote)
         AddHandler fNote.SaveEvent, AddressOf SaveNote
@@ -288,8 +288,8 @@ ErrHandle:
 
         For Each cItem As clsItem In cNotes
             lItem = ListView1.Items.Add(cItem.Title)
-            ' Only CR+LF pairs become spaces, so multi-line text fits on one row.
-            lItem.SubItems.Add(Replace(cItem.DescText, vbCrLf, " "))
+            ' Each line break, CR+LF or a bare LF, becomes a space, so multi-line text fits on one row.
+            lItem.SubItems.Add(Replace(Replace(cItem.DescText, vbCrLf, " "), vbLf, " "))
             ' The note ID is kept as the item's Name string and read back with CInt on
             ' double-click.
             lItem.Name = cItem.ID
@@ -305,19 +305,22 @@ ErrHandle:
     Private Sub CloseNoteForm(ByRef cNote As clsItem, ByRef fNote As frmNote)
         SaveNote(cNote)
         fNote.Hide()
-        RemoveHandler fNote.SaveEvent, AddressOf SaveNote
-        RemoveHandler fNote.CloseNote, AddressOf CloseNoteForm
-        RemoveHandler fNote.NewNote, AddressOf NewNote
-        RemoveHandler fNote.DeleteNote, AddressOf DeleteNote
     End Sub
 
     Private Sub DeleteNote(ByRef cNote As clsItem, ByRef fNote As frmNote)
         CloseNoteForm(cNote, fNote)
+        RemoveHandler fNote.SaveEvent, AddressOf SaveNote
+        RemoveHandler fNote.CloseNote, AddressOf CloseNoteForm
+        RemoveHandler fNote.NewNote, AddressOf NewNote
+        RemoveHandler fNote.DeleteNote, AddressOf DeleteNote
         ' CloseNoteForm saves the note first, so the data file is saved again after removal to
         ' leave it without this note.
         cNotes.RemoveByID(cNote.ID)
         cNotes.SaveDB(DATA_FILE)
         FillList()
+        ' A note's own close only hides it, so the deleted one is disposed: Show all and the list
+        ' no longer find it among the open forms.
+        fNote.Dispose()
     End Sub
 
     Private Sub NotifyIcon1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseClick

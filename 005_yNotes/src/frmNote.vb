@@ -71,7 +71,7 @@ Public Class frmNote
     End Sub
 
     Private Sub lblTitle_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblTitle.MouseDown
-        StartMove(Me)
+        If e.Button = Windows.Forms.MouseButtons.Left Then StartMove(Me)
     End Sub
 
     Public Sub FormToNote()
