@@ -17,6 +17,16 @@ Public Class LCDTesterTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ViewLogFileWritesTheLogAndOpensIt()
+        Dim cLog As Lorbeto.clsLog = CType(GetType(LCDTester.frmMain).Assembly.GetType("LCDTester.modSJ").GetField("cLog").GetValue(Nothing), Lorbeto.clsLog)
+        cLog.OverrideLogFilename(IO.Path.Combine(NewFolder(), "log.txt"))
+        cLog.AddAction("pending action", "", "")
+        Dim f As New LCDTester.frmMain
+        Assert.Equal(cLog.CurrentLogFilename, OpenedBy(Sub() Part(Of ToolStripMenuItem)(f, "ViewLogFileToolStripMenuItem").PerformClick()))
+        Assert.Contains("pending action", IO.File.ReadAllText(cLog.CurrentLogFilename))
+    End Sub
+
     ''' <summary>
     ''' Quit ends the process, so the program runs in a process of its own: a settings file beside
     ''' the exe makes that folder DATAPATH, and File, Quit is clicked with xdotool.

@@ -47,6 +47,9 @@ Public Class LorbetoBasicsTests
         Dim sFile As String = IO.Path.Combine(sFolder, "a.txt")
         Assert.True(cFile.WriteTextFile(sFile, "one" & vbCrLf & "two" & vbCrLf, True))
         Assert.True(cFile.IsUnicodeFile(sFile))
+        Dim sPlain As String = IO.Path.Combine(sFolder, "plain.txt")
+        cFile.WriteAsciiForced(sPlain, "plain")
+        Assert.False(cFile.IsUnicodeFile(sPlain))
         cFile.AppendToTextFile(sFile, "three", True)
         Dim sText As String = ""
         Assert.True(cFile.ReadTextAuto(sFile, sText, True))
@@ -54,7 +57,7 @@ Public Class LorbetoBasicsTests
         Assert.Equal(New String() {"one", "two", "three"}, cFile.TextFileIntoArray(sFile, True))
         cFile.WriteTextFile(IO.Path.Combine(sFolder, "b.zip"), "x")
         Dim colFiles As New Collection
-        cFile.FillFiles(sFolder, "*.txt", colFiles)
+        cFile.FillFiles(sFolder, "a*.txt", colFiles)
         Assert.Equal(1, colFiles.Count)
         Assert.Equal("a.txt", colFiles(1))
         Assert.Equal(sFolder, cFile.PathOnly(sFile))
@@ -76,6 +79,14 @@ Public Class LorbetoBasicsTests
         Assert.EndsWith("<ITEM><A>2</A></ITEM>", arrItems(1))
         Assert.Equal("{\colortbl;\red255;}", cHtml.ExtractWithTags("x{\colortbl;\red255;}y", "{\colortbl", ";}"))
         Assert.Equal(Color.Red.ToArgb, cHtml.ExtractColour(cHtml.EncloseColour(Color.Red, "<C>", "</C>"), "<C>", "</C>").ToArgb)
+
+        Dim sEntities As String = "a &hellip; b &#65;"
+        cHtml.HTMLConstToChar(sEntities)
+        Assert.Equal("a ... b A", sEntities)
+        Assert.Equal("pre<a></a>post", cHtml.DeleteFirstTaggedSection("pre<a>x</a>post", "<a>", "</a>", False))
+        Assert.Equal("prepost", cHtml.DeleteFirstTaggedSection("pre<a>x</a>post", "<a>", "</a>", True))
+        Assert.Equal("<a>y</a>post", cHtml.ReplaceFirstTaggedSection("<a>x</a>post", "<a>", "</a>", "y", False))
+        Assert.Equal("prey", cHtml.ReplaceFirstTaggedSection("pre<a>x</a>", "<a>", "</a>", "y", True))
     End Sub
 
 End Class

@@ -14,6 +14,8 @@ Public Class LorbetoLibraryTests
         Dim cText As New clsText(cLog)
         Assert.True(cText.StringsEqual("Milk", "mILK"))
         Assert.Equal(3, cText.Wordcount("one two  three"))
+        Assert.Equal(2, cText.Wordcount("one two "))
+        Assert.Equal(2, cText.Wordcount("one two" & vbCrLf))
         Assert.Equal(2, cText.CountStringInString("a,b,c", ","))
         Assert.Equal("a b", cText.RemoveDblSpaces("a   b"))
         Assert.Equal({"x", "y"}, cText.TextStringToArray("x" & vbCrLf & "y"))
@@ -37,6 +39,12 @@ Public Class LorbetoLibraryTests
         Assert.True(String.IsNullOrEmpty(cRTF.RTFToMarkup(sBroken)))
         Assert.True(String.IsNullOrEmpty(cRTF.RtfToTxt(sBroken)))
         Assert.Equal("", cRTF.RTFToMarkup(""))
+
+        Assert.Equal("[u]lined[/u] end", cRTF.RTFToMarkup("{\rtf1\ansi \ul lined\ul0  end\par}").Trim)
+        cRTF.txtMain.Text = "abab"
+        cRTF.ReplaceAll("ab", "", True)
+        Assert.Equal("", cRTF.txtMain.Text)
+        Assert.Equal(2, cRTF.ReplaceCount)
     End Sub
 
     <Fact>
@@ -48,6 +56,7 @@ Public Class LorbetoLibraryTests
         Assert.Equal("MAR", cDates.ShortMonthNames(3))
         Dim cFunctions As New clsDateFunctions
         Assert.Equal(CDate("2024-03-01").ToString(cFunctions.DateFormatString), cFunctions.ShortFormatDate(#3/1/2024#))
+        Assert.StartsWith(CStr(Now.Hour) & ".", cFunctions.ConvertMyDateVar("$TIME$"))
     End Sub
 
     <Fact>
@@ -85,6 +94,9 @@ Public Class LorbetoLibraryTests
             IO.File.WriteAllText(IO.Path.Combine(sDict, "2of12inf.txt"), "apple" & vbCrLf & "John" & vbCrLf)
             IO.File.WriteAllText(IO.Path.Combine(sDict, "Custom.txt"), "")
             Dim cSpell As New clsSpell
+            Dim sScene As String = "Hello, world! it's fine."
+            cSpell.CleanUpScene(sScene)
+            Assert.Equal("Hello  world  it's fine ", sScene)
             Assert.True(cSpell.InitDict())
             Assert.True(cSpell.WordOK("APPLE"))
             Assert.True(cSpell.WordOK("John's"))
@@ -109,7 +121,7 @@ Public Class LorbetoLibraryTests
         Dim sApp As String = NewFolder()
         Dim sLanguages As String = IO.Path.Combine(sApp, "Languages")
         IO.Directory.CreateDirectory(sLanguages)
-        IO.File.WriteAllText(IO.Path.Combine(sLanguages, "german.txt"), "# comment" & vbCrLf & "Deutsch" & vbCrLf & "Find||Suchen" & vbCrLf & "&Exit||&Beenden" & vbCrLf & "Open||" & vbCrLf)
+        IO.File.WriteAllText(IO.Path.Combine(sLanguages, "german.txt"), "# comment" & vbCrLf & "Deutsch" & vbCrLf & "Find||Suchen" & vbCrLf & "&Exit||&Beenden" & vbLf & "Open||" & vbCrLf)
         Dim cLang As New clsLang(cLog, sApp)
         Assert.Equal(1, cLang.LanguageCount)
         Assert.Equal("Deutsch", cLang(1))
@@ -128,12 +140,18 @@ Public Class LorbetoLibraryTests
         Dim sWritten As String = IO.File.ReadAllText(sTemplate)
         Assert.StartsWith("# Translation template.", sWritten)
         Assert.Contains("&Exit||", sWritten)
+        Dim sAdded As String = IO.Path.Combine(sApp, "added.txt")
+        cLang.AddCommentToTemplate("menu", sAdded)
+        cLang.AddStringToTemplate("Open", sAdded)
+        cLang.AddStringToTemplate("Quit", sAdded)
+        Assert.Equal({"# menu", "Open||", "Quit||"}, IO.File.ReadAllLines(sAdded))
 
         Dim cLocalise As New clsLocalise
         cLocalise.Init(sLanguages)
         Assert.Equal("Deutsch", cLocalise(1))
         cLocalise.LoadLanguage(1)
         Assert.Equal("Suchen", cLocalise.GetTranslation("Find"))
+        Assert.Equal("Open", cLocalise.GetTranslation("Open"))
 
         Dim cNone As New clsLang(cLog, NewFolder())
         Assert.Equal(0, cNone.LanguageCount)
@@ -253,6 +271,8 @@ Public Class LorbetoLibraryTests
         Dim Entry As Reflection.Assembly = If(Reflection.Assembly.GetEntryAssembly, GetType(clsApp).Assembly)
         Assert.Equal(IO.Path.GetDirectoryName(Entry.Location), App.Path)
         Assert.Equal(App.Path, New clsApp().Path)
+        Assert.Equal(App.Path & IO.Path.DirectorySeparatorChar, App.PathWithSlash)
+        Assert.Equal(App.PathWithSlash, New clsApp().PathWithSlash)
         Assert.Equal(Entry.GetName.Version.ToString, New clsSubs().AppVersion)
         Assert.Equal(Entry.GetName.Name & ".exe", App.ExeName)
         Assert.Equal("Not Windows", New clsOSInfo().fOSName)
@@ -262,7 +282,7 @@ Public Class LorbetoLibraryTests
     End Sub
 
     <Fact>
-    Public Sub DelaysWaitAndAMissingSoundOrHelpFileIsLogged()
+    Public Sub DelaysWaitAMissingSoundIsLoggedAndHelpOpens()
         Dim Watch As Stopwatch = Stopwatch.StartNew
         Call New clsDelay().Delay(0.3)
         cDelay.Sleep(200)
@@ -270,11 +290,9 @@ Public Class LorbetoLibraryTests
         Dim sFolder As String = NewFolder()
         cLog.OverrideLogFilename(IO.Path.Combine(sFolder, "log.txt"))
         Call New clsSounds(cLog).PlayWavAndWait(IO.Path.Combine(sFolder, "missing.wav"))
-        Call New clsHelp(cLog).ShowHelpFile(sFolder, "missing.htm")
         cLog.WriteActionsToLog()
-        Dim sLog As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "log.txt"))
-        Assert.Contains("[clsSounds.PlayWavAndWait]", sLog)
-        Assert.Contains("[clsFile.RunFile]", sLog)
+        Assert.Contains("[clsSounds.PlayWavAndWait]", IO.File.ReadAllText(IO.Path.Combine(sFolder, "log.txt")))
+        Assert.Equal(IO.Path.Combine(sFolder, "help.htm"), OpenedBy(Sub() Call New clsHelp(cLog).ShowHelpFile(sFolder, "help.htm")))
     End Sub
 
 End Class

@@ -70,6 +70,29 @@ Friend Module TestFolder
         If Typed Is Nothing Then Return AnswerDialogs(TitlePattern, "key Return")
         Return AnswerDialogs(TitlePattern, "key ctrl+a BackSpace ; type """ & Typed & """ ; key Return")
     End Function
+
+    ''' <summary>
+    ''' Runs Opening with a stand-in for xdg-open, the desktop's opener, first on the PATH, and gives
+    ''' the name that it was handed, waiting up to 10 seconds; "" if none.
+    ''' </summary>
+    Function OpenedBy(ByVal Opening As Action) As String
+        Dim sFolder As String = NewFolder()
+        Dim sOpened As String = IO.Path.Combine(sFolder, "opened.txt")
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & sOpened & """.part && mv """ & sOpened & """.part """ & sOpened & """" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.Combine(sFolder, "xdg-open") & """").WaitForExit()
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", sFolder & IO.Path.PathSeparator & sPath)
+        Try
+            Opening()
+            For i As Integer = 1 To 40
+                If IO.File.Exists(sOpened) Then Return IO.File.ReadAllText(sOpened)
+                Threading.Thread.Sleep(250)
+            Next
+            Return ""
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
+    End Function
 End Module
 
 Friend Module ProgramRuns

@@ -17,7 +17,7 @@ Public Class App
 
     Public Shared ReadOnly Property PathWithSlash() As String
         Get
-            Return IO.Path.Combine(My.Application.Info.DirectoryPath, SEPCHAR)
+            Return My.Application.Info.DirectoryPath & SEPCHAR
         End Get
     End Property
 

@@ -14,7 +14,7 @@ Public Class clsApp
 
     Public ReadOnly Property PathWithSlash() As String
         Get
-            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, SEPCHAR)
+            Return My.Application.Info.DirectoryPath & SEPCHAR
         End Get
     End Property
 

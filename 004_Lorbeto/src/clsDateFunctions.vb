@@ -260,8 +260,8 @@ Public Class clsDateFunctions
         ConvString = Replace(ConvString, "$TODAY$", ShortFormatDate(Now), 1, , CompareMethod.Text)
         ' Example: run on 25 Dec 2001, this gives 18 Dec 2001 in the local short format.
         ConvString = Replace(ConvString, "$7DAYSAGO$", ShortFormatDate(DateMinus(Now, 7)), 1, , CompareMethod.Text)
-        ' hh is the 12-hour clock with no AM/PM marker, so 14:05:09 gives 02.05.09.
-        ConvString = Replace(ConvString, "$TIME$", Format(Now, "hh.mm.ss"), 1, , CompareMethod.Text)
+        ' H is the 24-hour clock, as in clsDateSubs, so 14:05:09 gives 14.05.09.
+        ConvString = Replace(ConvString, "$TIME$", Format(Now, "H.mm.ss"), 1, , CompareMethod.Text)
 
         Return ConvString
 

@@ -4,7 +4,7 @@ Imports System.Text
 Namespace Lorbeto
 ''' <summary>
 ''' File and folder helpers. Text is written as UTF-8 with a byte order mark when Unicode is set,
-''' else in the system's default encoding; reading detects a byte order mark.
+''' else in the system's default encoding with none; reading detects a byte order mark.
 ''' </summary>
 Public Class clsFile
 
@@ -26,6 +26,8 @@ Public Class clsFile
 
     Private Function TextEncoding(ByVal Unicode As Boolean) As Encoding
         If Unicode Then Return New UTF8Encoding(True)
+        ' A plain write has no byte order mark; Mono's default encoding, UTF-8, would write one.
+        If Encoding.Default.CodePage = Encoding.UTF8.CodePage Then Return New UTF8Encoding(False)
         Return Encoding.Default
     End Function
 
@@ -129,11 +131,13 @@ Public Class clsFile
     End Sub
 
     ''' <summary>
-    ''' Opens a file or web address with the program the system has for it.
+    ''' Opens a file or web address with the program the system has for it: off Windows, xdg-open,
+    ''' the desktop's opener.
     ''' </summary>
     Public Sub RunFile(ByVal Filename As String)
         Try
-            Process.Start(Filename)
+            Dim osInfo As New clsOSInfo
+            If osInfo.fOSName = osInfo.NotWindowsOSString Then Process.Start("xdg-open", """" & Filename & """") Else Process.Start(Filename)
         Catch ex As Exception
             LogError(ex, Reflection.MethodBase.GetCurrentMethod)
         End Try

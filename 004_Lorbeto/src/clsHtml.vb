@@ -110,7 +110,7 @@ Public Class clsHtml
         tStr = HttpUtility.HtmlEncode(StringToStrip)
         Return tStr
     End Function
-    Sub HTMLConstToChar(ByVal StringToStrip As String)
+    Sub HTMLConstToChar(ByRef StringToStrip As String)
         Dim tStr As String
         Dim iLoc As Integer
         If Trim(StringToStrip) = "" Then Exit Sub
@@ -533,15 +533,8 @@ EncodeBase64ByteErr:
                 End If
                 iEndLoc = InStr(iStartLoc, TextString, CloseTag, CompareMethod.Text)
                 If iEndLoc > 0 Then
-                    If iStartLoc = 1 Then ' starts at beginning
-                        TextString = Mid(TextString, iEndLoc + CloseLength + 1)
-                    Else
-                        If iEndLoc = Len(TextString) Then ' ends at end
-                            TextString = Left(TextString, iStartLoc - 1)
-                        Else ' needs replacing in the middle
-                            TextString = Left(TextString, iStartLoc + (OpenLength - 1)) & Mid(TextString, iEndLoc + (CloseLength + 1))
-                        End If
-                    End If
+                    ' OpenLength and CloseLength are the lengths of the tags that stay.
+                    TextString = Left(TextString, iStartLoc - 1 + OpenLength) & Mid(TextString, iEndLoc + Len(CloseTag) - CloseLength)
                 End If
             End If
 
@@ -567,15 +560,8 @@ EncodeBase64ByteErr:
                 End If
                 iEndLoc = InStr(iStartLoc, TextString, CloseTag, CompareMethod.Text)
                 If iEndLoc > 0 Then
-                    If iStartLoc = 1 Then ' starts at beginning
-                        TextString = ReplaceWith & Mid(TextString, iEndLoc + CloseLength + 1)
-                    Else
-                        If iEndLoc = Len(TextString) Then ' ends at end
-                            TextString = Left(TextString, iStartLoc - 1) & ReplaceWith
-                        Else ' needs replacing in the middle
-                            TextString = Left(TextString, iStartLoc + (OpenLength - 1)) & ReplaceWith & Mid(TextString, iEndLoc + (CloseLength + 1))
-                        End If
-                    End If
+                    ' OpenLength and CloseLength are the lengths of the tags that stay.
+                    TextString = Left(TextString, iStartLoc - 1 + OpenLength) & ReplaceWith & Mid(TextString, iEndLoc + Len(CloseTag) - CloseLength)
                 End If
             End If
         Catch ex As Exception

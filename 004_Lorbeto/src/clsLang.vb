@@ -294,8 +294,8 @@ Public Class clsLang
         Else
             cFile.ReadAsciiForced(LanguageFilename, TextFile)
         End If
-        ' Only CR LF ends a line here.
-        Dim colLines() As String = Split(TextFile, vbCrLf)
+        ' LF ends a line; the Trim below drops the CR of a CR LF.
+        Dim colLines() As String = Split(TextFile, vbLf)
         For Each strLine In colLines
             strLine = strLine.Trim
             ' Tabs are removed anywhere in the line, not just at the ends.
@@ -703,10 +703,10 @@ Public Class clsLang
     ''' empty.
     ''' </summary>
     Public Sub AddStringToTemplate(ByVal strResource As String, ByVal TemplateFile As String)
-        cFile.AppendToTextFile(TemplateFile, strResource & "||", False)
+        cFile.AppendToTextFile(TemplateFile, strResource & "||" & vbCrLf, False)
     End Sub
     Public Sub AddCommentToTemplate(ByVal strComment As String, ByVal TemplateFile As String)
-        cFile.AppendToTextFile(TemplateFile, "# " & strComment, False)
+        cFile.AppendToTextFile(TemplateFile, "# " & strComment & vbCrLf, False)
     End Sub
     ''' <summary>
     ''' Each form is constructed only to read its controls. The cLog used here is the parameter, not

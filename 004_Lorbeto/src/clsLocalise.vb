@@ -164,10 +164,9 @@ Public Class clsLocalise
                             LoadedLanguageName = LineOfData
                             FirstFound = True
                         Else
-                            ' Splitting and rejoining trims the spaces around "||". A line without
-                            ' "||" is stored as a bare "||", whose empty key GetTranslation never
-                            ' looks up.
-                            LoadedLanguage.Add(BeforeBreak(LineOfData) & "||" & AfterBreak(LineOfData))
+                            ' Splitting and rejoining trims the spaces around "||". A line with
+                            ' either side empty, such as an untranslated "Quit||", is skipped.
+                            If BeforeBreak(LineOfData) <> "" And AfterBreak(LineOfData) <> "" Then LoadedLanguage.Add(BeforeBreak(LineOfData) & "||" & AfterBreak(LineOfData))
                         End If
                     End If
                 End If

@@ -95,6 +95,8 @@ Public Class clsRTF
 
             Try
                 If strRTF.Contains("\ul") Then
+                    ' \ul0 ends underline as \ulnone does.
+                    strRTF = Replace(strRTF, "\ul0", "\ulnone")
                     strRTF = ShiftFormatting(strRTF, "\ulnone\")
                     strRTF = ShiftFormatting(strRTF, "\ul\")
                     strRTF = Replace(strRTF, "\ulnone ", "[/u]")
@@ -312,7 +314,8 @@ Public Class clsRTF
         ' The first pass removes a tag together with the space after it, and the second removes
         ' any tag left without one, so no stray space remains.
         For iPass As Integer = 1 To 2
-            strCloseTag = "/par"
+            ' A paragraph ends at its line end, the last one at the end of the text.
+            strCloseTag = vbLf
             If iPass = 1 Then
                 strOpenTag = "[" & AlignChar & "] "
             Else
@@ -322,7 +325,7 @@ Public Class clsRTF
             If RTF.Text.Contains(strOpenTag) Then
                 Dim iStart As Integer = InStr(RTF.Text, strOpenTag)
                 Do While iStart > 0
-                    Dim iEnd As Integer = InStr(iStart, RTF.Text, strCloseTag)
+                    Dim iEnd As Integer = InStr(iStart, RTF.Text & strCloseTag, strCloseTag)
                     If iEnd > iStart Then
                         RTF.Select(iStart - 1, iEnd - iStart)
                         RTF.SelectionAlignment = Align
@@ -568,8 +571,9 @@ Public Class clsRTF
                     Else
                         CursorLoc = InStr(CursorLoc + lngReplaceLen, txtMain.Text, SearchString, vbTextCompare)
                     End If
-                    ' Stops if a search does not move forward.
-                    If CursorLoc <= OldCursor Then
+                    ' Stops if a search does not move forward. After an empty replacement the next
+                    ' match may start where the last one did, as the text there got shorter.
+                    If CursorLoc < OldCursor Or (CursorLoc = OldCursor And SearchString = "") Then
                         Exit Do
                     End If
                 Loop

@@ -107,7 +107,7 @@ L0:
         On Error GoTo L1
 
         If Trim(StringToClean) = "" Then Exit Sub
-        ' Byte Pos holds character Pos, so slots 0 and Len + 1 stay zero.
+        ' Byte Pos holds character Pos; slots 0 and Len + 1 are left out of the result.
         Dim TempArray(Len(StringToClean) + 1) As Byte
 
         For Pos = 1 To Len(StringToClean)
@@ -124,7 +124,7 @@ L0:
             End Select
         Next
 
-        StringToClean = cHtml.ByteArrayToString(TempArray)
+        StringToClean = New String(TempArray.Skip(1).Take(Len(StringToClean)).Select(Function(b) Chr(b)).ToArray)
         Exit Sub
 L1:
         cLog.AddAction(Err.Description & " (" & CStr(Err.Number) & ")", "CleanUpScene")

@@ -497,11 +497,11 @@ Namespace Lorbeto
                 Next
 
                 ' Only word ends followed by a delimiter are counted above, so one is added for
-                ' the last word. Any non-empty input gives at least 1. Example: "one two" counts
-                ' one end and returns 2.
+                ' a last word with no delimiter after it. Any non-empty input gives at least 1.
+                ' Example: "one two" counts one end and returns 2; "one two " returns 2 too.
                 If NumberOfWords = 0 Then
                     NumberOfWords = 1
-                Else
+                ElseIf LastChar <> " "c Then
                     NumberOfWords += 1
                 End If
 
