@@ -16,8 +16,12 @@ Public Class LorbetoDialogTests
         Dim Answer = AnswerDialog("^Pick a day$", Nothing)
         Assert.Equal(#3/5/2024#, cGetDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
+        ' OK with an emptied field says "Invalid Date" and keeps the dialog open.
+        Answer = AnswerDialogs("^Pick a day$", "key ctrl+a BackSpace ; mousemove --window {w} 335 25 click 1", "^Lorbeto$", "key Return", "^Pick a day$", "key Escape")
+        Assert.Equal(0.0, cGetDate.GetDate("Pick a day", #3/5/2024#).ToOADate)
+        Answer.Wait()
 
-        Answer = AnswerDialogs("^Enter the date", "key Return", "^Enter the date", "key Return", "^Lorbeto$", "key Return", "^Enter the date", "key Escape")
+        Answer = AnswerDialogs("^Start Date$", "key Return", "^End Date$", "key Return", "^Lorbeto$", "key Return", "^Start Date$", "key Escape")
         Assert.False(cGetDate.GetStartAndEndDate(#5/10/2024#, #5/1/2024#))
         Answer.Wait()
 
@@ -66,6 +70,25 @@ Public Class LorbetoDialogTests
         cPic.CurrentX = 100 : cPic.CurrentY = 0
         cPic.Print("Hi")
         Assert.True(cPic.CurrentY > 0)
+        cPic.Cls()
+        cPic.Line(0, 0, 50, 10, Color.Red, False, True)
+        Assert.Equal(Color.Blue.ToArgb, CType(pic.Image, Bitmap).GetPixel(5, 5).ToArgb)
+
+        ' Each update shows only its own text over its bar.
+        Dim Twice As New PictureBox With {.Width = 200, .Height = 20}, Once As New PictureBox With {.Width = 200, .Height = 20}
+        f.Controls.Add(Twice)
+        f.Controls.Add(Once)
+        cProgress.ShowProgressPercentForced(Twice, 25, 100, Color.Black, Color.Blue)
+        cProgress.ShowProgressStringForced(Twice, 3, 4, "Page 3 of 4")
+        cProgress.ShowProgressStringForced(Once, 3, 4, "Page 3 of 4")
+        Dim ShownTwice As New Bitmap(200, 20), ShownOnce As New Bitmap(200, 20)
+        Twice.DrawToBitmap(ShownTwice, New Rectangle(0, 0, 200, 20))
+        Once.DrawToBitmap(ShownOnce, New Rectangle(0, 0, 200, 20))
+        For x As Integer = 0 To 199
+            For y As Integer = 0 To 19
+                Assert.Equal(ShownOnce.GetPixel(x, y), ShownTwice.GetPixel(x, y))
+            Next
+        Next
         f.Close()
     End Sub
 
@@ -81,6 +104,9 @@ Public Class LorbetoDialogTests
         Doc.PrintController = Preview
         Doc.Print()
         Assert.True(Preview.GetPreviewPageInfo.Length > 1)
+        f.SetPrinterName("OtherPrinter")
+        f.Show()
+        Assert.Equal("OtherPrinter", Part(Of Label)(f, "lblPrinterName").Text)
 
         Dim Plain As New Printing.PrintDocument With {.PrintController = New Printing.PreviewPrintController}
         Dim PlainPages As Integer = 0
@@ -97,6 +123,13 @@ Public Class LorbetoDialogTests
         Dim Answer = AnswerDialog("^Choose one$", sFile)
         Assert.Equal(sFile, New clsFileSel(cLog).GetFile(sFolder, "pick.txt", "Choose one", "*.txt"))
         Answer.Wait()
+        Answer = AnswerDialog("^Choose several$", sFile)
+        Assert.Equal({sFile}, New clsFileSel(cLog).GetFiles(sFolder, "Choose several", "*.txt").Cast(Of String).ToArray)
+        Answer.Wait()
+        ' An existing file is refused when saving must not overwrite; the dialog shows again.
+        Answer = AnswerDialogs("^Save as$", "key ctrl+a BackSpace ; type """ & sFile & """ ; key Return", "^Lorbeto$", "key Return", "^Save as$", "key Escape")
+        Assert.Equal("", New clsFileSel(cLog).GetOutputFilename("Save as", sFolder, "new.txt", "*.txt", True))
+        Answer.Wait()
     End Sub
 
     <Fact>
@@ -105,6 +138,10 @@ Public Class LorbetoDialogTests
         Dim Server As Net.Sockets.TcpListener = UpdateServer.Start(sFolder, 0)
         Dim OldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CType(Server.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim sReportFile As String = IO.Path.Combine(sFolder, "BugReport2.php")
+        cLog.OverrideLogFilename(IO.Path.Combine(sFolder, "log.txt"))
+        cLog.AddAction("a&b=c", "", "")
+        cLog.WriteActionsToLog()
         Try
             ' The report window's buttons are clicked on its own thread; the message boxes they open
             ' (no email address, then "submitted") are answered with xdotool.
@@ -118,16 +155,29 @@ Public Class LorbetoDialogTests
                                       Part(Of Button)(f, "cmdExit").PerformClick()
                                   End Sub)
                 End Sub)
-            Call New clsShowError(cLog).ShowErr(New InvalidOperationException("Boom"), Reflection.MethodBase.GetCurrentMethod)
+            Err.Number = 5
+            Err.Description = "Boom"
+            Call New clsShowError(cLog).ShowErrObj(Err, "while saving", Reflection.MethodBase.GetCurrentMethod)
             Driver.Wait()
             Answer.Wait()
+            Dim sReport As String = IO.File.ReadAllText(sReportFile)
+            Assert.Contains("Token=Lorbeto", sReport)
+            Assert.Contains("&OS=Not+Windows&", sReport)
+            Assert.Contains("&Err=" & Web.HttpUtility.UrlEncode("Error 5 - Boom: while saving in ErrorReportIsPostedToTheServer of LorbetoDialogTests") & "&Log=", sReport)
+            Assert.Contains(Web.HttpUtility.UrlEncode("a&b=c"), sReport)
+
+            ' The dialog made with a translation submits too.
+            IO.File.Delete(sReportFile)
+            Dim Translated As New frmShowError(cLog, New clsLang(cLog, NewFolder()))
+            Part(Of TextBox)(Translated, "txtEmail").Text = "jo@vendor.example"
+            Answer = AnswerDialog("^Lorbeto$", Nothing)
+            CallPrivate(Translated, "cmdSubmit_Click", Nothing, EventArgs.Empty)
+            Answer.Wait()
+            Assert.Contains("Token=Lorbeto", IO.File.ReadAllText(sReportFile))
         Finally
             Net.WebRequest.DefaultWebProxy = OldProxy
             Server.Stop()
         End Try
-        Dim sReport As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "BugReport2.php"))
-        Assert.Contains("Token=Lorbeto", sReport)
-        Assert.Contains("Boom", sReport)
 
         Dim cErrors As New clsErrorHandler
         cErrors.AddError("first")
@@ -145,6 +195,13 @@ Public Class LorbetoDialogTests
         Part(Of CheckBox)(f, "chkCaseSensitive").Checked = True
         Part(Of Button)(f, "cmdFind").PerformClick()
         Assert.Equal({"milk/True"}, Found.ToArray)
+        ' The drop-down keeps the ten newest terms, newest first.
+        For i As Integer = 1 To 11
+            Part(Of ComboBox)(f, "cmbFind").Text = "term" & CStr(i)
+            Part(Of Button)(f, "cmdFind").PerformClick()
+        Next
+        Assert.Equal("term11", Part(Of ComboBox)(f, "cmbFind").Items(0))
+        Assert.Equal(10, Part(Of ComboBox)(f, "cmbFind").Items.Count)
         f.ResetControls(True, True)
         Assert.False(Part(Of ComboBox)(f, "cmbReplace").Visible)
         f.Close()
@@ -206,6 +263,8 @@ Public Class LorbetoDialogTests
         Dim f As New frmSplash("Prog", "Does things", "Maker")
         f.Show()
         Assert.NotNull(f.Picture1.BackgroundImage)
+        ' The labels draw over a picture with an alpha channel.
+        Assert.Equal(Imaging.PixelFormat.Format32bppArgb, f.Picture1.BackgroundImage.PixelFormat)
         Assert.Equal("Prog", Part(Of Label)(f, "lblApp").Text)
         Assert.EndsWith("Maker", f.lblCopyright.Text)
         f.UpdateSplash("Loading")

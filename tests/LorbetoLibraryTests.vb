@@ -192,6 +192,7 @@ Public Class LorbetoLibraryTests
                 Using c As Net.Sockets.TcpClient = Listener.AcceptTcpClient()
                     Dim buf(99) As Byte
                     Dim n As Integer = c.GetStream.Read(buf, 0, 100)
+                    Threading.Thread.Sleep(1000) ' a reply later than the first read after sending
                     c.GetStream.Write(buf, 0, n)
                     Threading.Thread.Sleep(2000)
                 End Using

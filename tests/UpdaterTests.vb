@@ -11,6 +11,7 @@ Public Class UpdaterTests
         Public WithEvents Updater As frmUpdater
         Public Statuses As New List(Of String)
         Public NewVersion As String = ""
+        Public Settings As clsSettings
         Private Sub Updater_Status(ByVal Message As String) Handles Updater.Status
             Statuses.Add(Message)
         End Sub
@@ -25,7 +26,7 @@ Public Class UpdaterTests
         cSettings.sSet("ProxyType", 2)
         cSettings.sSet("ProxyServer", "127.0.0.1")
         cSettings.sSet("ProxyPort", CStr(Port))
-        Run = New UpdateRun With {.Updater = New frmUpdater(cSettings, cLog)}
+        Run = New UpdateRun With {.Updater = New frmUpdater(cSettings, cLog), .Settings = cSettings}
         Dim cWww As New clsWww(cLog)
         Return Run.Updater.CheckForUpdate(True, cWww.GenVersionLink("Prog", False), cWww.GenDetailsLink("Prog", False), "ProgUpd.exe", NewFolder(), "1.2.0.0", "Prog")
     End Function
@@ -43,6 +44,9 @@ Public Class UpdaterTests
             IO.File.WriteAllText(IO.Path.Combine(sFolder, "Prog_details.txt"), "Line one" & vbLf & "Line two")
             CallPrivate(Run.Updater, "cmdShowDetail_Click", Nothing, EventArgs.Empty)
             Assert.Equal("Line one" & vbCrLf & "Line two", Part(Of TextBox)(Run.Updater, "txtDetails").Text)
+            ' The found update counts as today's check, so a daily check waits until tomorrow.
+            Run.Settings.sSet("UpdateCheckV2Frequency", 2)
+            Assert.False(Run.Updater.DoCheckNow)
 
             IO.File.WriteAllText(IO.Path.Combine(sFolder, "Prog_current.txt"), "1.2.0.0" & vbLf & "http://www.vendor.example/ProgUpd.exe")
             Assert.False(CheckAgainst(Port, Run))

@@ -11,17 +11,20 @@ Public Class clsDraw
     End Sub
 
     ''' <summary>
-    ''' Draws TextString centred on Pic1's image, moved by XOffset and YOffset pixels. The picture
-    ''' box gets an image of its own size when it has none or ClearFirst is set.
+    ''' Draws TextString centred on Pic1's background picture where it has one (clsProgress draws
+    ''' each update's bar anew there), else on its image, moved by XOffset and YOffset pixels.
+    ''' Without a background picture the box gets an image of its own size when it has none or
+    ''' ClearFirst is set.
     ''' </summary>
     Public Sub PrintDeadCenter(ByRef Pic1 As PictureBox, ByVal TextString As String, ByVal ClearFirst As Boolean, ByVal XOffset As Integer, ByVal TextColour As Color, ByVal YOffset As Integer)
         If Pic1.Width <= 0 OrElse Pic1.Height <= 0 Then Exit Sub
-        If ClearFirst OrElse Pic1.Image Is Nothing Then Pic1.Image = New Bitmap(Pic1.Width, Pic1.Height)
-        Using g As Graphics = Graphics.FromImage(Pic1.Image)
+        If Pic1.BackgroundImage Is Nothing AndAlso (ClearFirst OrElse Pic1.Image Is Nothing) Then Pic1.Image = New Bitmap(Pic1.Width, Pic1.Height)
+        Dim Target As Image = If(Pic1.BackgroundImage, Pic1.Image)
+        Using g As Graphics = Graphics.FromImage(Target)
             If ClearFirst Then g.Clear(Pic1.BackColor)
             Dim szText As SizeF = g.MeasureString(TextString, mvarFont)
             Using br As New SolidBrush(TextColour)
-                g.DrawString(TextString, mvarFont, br, (Pic1.Image.Width - szText.Width) / 2 + XOffset, (Pic1.Image.Height - szText.Height) / 2 + YOffset)
+                g.DrawString(TextString, mvarFont, br, (Target.Width - szText.Width) / 2 + XOffset, (Target.Height - szText.Height) / 2 + YOffset)
             End Using
         End Using
         Pic1.Invalidate()

@@ -50,12 +50,12 @@ Public Class clsGetDate
       ' the last entries become the next defaults.
       Do
         With fm
-          .DefaultDate = StartDate : .Text = StartTitle
-          StartDate = .GetDate("", Date.MinValue)
+          .DefaultDate = StartDate
+          StartDate = .GetDate(StartTitle, Date.MinValue)
           If .DialogResult = DialogResult.Cancel Then Exit Function
 
-          .DefaultDate = EndDate : .Text = EndTitle
-          EndDate = .GetDate("", Date.MinValue)
+          .DefaultDate = EndDate
+          EndDate = .GetDate(EndTitle, Date.MinValue)
           If .DialogResult = DialogResult.Cancel Then Exit Function
 
           If EndDate < StartDate Then MsgBox("Start date must be earlier than end date")

@@ -269,8 +269,12 @@ Public Class clsPicBox
     Public Sub Cls()
 
         ' The new bitmap takes the picture box's current size and is not painted with Backcolor;
-        ' CurrentX and CurrentY are unchanged.
+        ' CurrentX and CurrentY are unchanged. G draws on the new bitmap from here on.
         CreateB()
+        G.Dispose()
+        G = Graphics.FromImage(B)
+        G.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+        G.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
 
         PictureBox1.Image = B
 

@@ -1,7 +1,7 @@
 Namespace Lorbeto
 ''' <summary>
-''' Builds one message line of the form "Error N - description in Method of Type" and passes it to
-''' frmShowError. Failures while building or showing the message go to the logger and are not
+''' Builds one message line of the form "Error N - description" and passes it to frmShowError,
+''' which adds " in Method of Type". Failures while building or showing the message go to the logger and are not
 ''' rethrown, so callers can use these methods inside their own Catch blocks.
 ''' </summary>
 Public Class clsShowError
@@ -51,9 +51,9 @@ Public Class clsShowError
             Dim iNumber As Long = 0
             Dim sDesc As String = Ex1.Message
             ' For example, a method LoadData declared in frmMain gives "Error 0 - <message> in
-            ' LoadData of frmMain". A Nothing Method throws here, so the error ends up in the log
-            ' and no dialog is shown.
-            Dim sError As String = "Error " & iNumber & " - " & sDesc & " in " & Method.Name & " of " & Method.DeclaringType.Name
+            ' LoadData of frmMain" in the dialog. A Nothing Method throws there, so the error ends
+            ' up in the log and no dialog is shown.
+            Dim sError As String = "Error " & iNumber & " - " & sDesc
             ShowErr(sError, Method, HelpPage)
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -74,8 +74,9 @@ Public Class clsShowError
         Try
             Dim iNumber As Long = oErr.Number
             Dim sDesc As String = oErr.Description
+            If ExtraDesc <> "" Then sDesc = sDesc & ": " & ExtraDesc
 
-            Dim sError As String = "Error " & iNumber & " - " & sDesc & " in " & Method.Name & " of " & Method.DeclaringType.Name
+            Dim sError As String = "Error " & iNumber & " - " & sDesc
 
             ShowErr(sError, Method, HelpPage)
         Catch ex As Exception

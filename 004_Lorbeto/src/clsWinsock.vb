@@ -285,9 +285,11 @@ Public Class clsWinsock
         'This will read the data in from the stream, and buffer it internally. When
         'when GetData is called later, it will return the data.
         If mvarState <> eState.sckOpen Then Exit Sub 'Should be irrelevant - we generally only call this if Not Busy
-        ' Returning here leaves the one-shot timer unarmed; polling resumes only when
-        ' StartReadTimer runs again.
-        If NS1.DataAvailable = False Then Exit Sub
+        ' With no data yet the one-shot timer is re-armed, so a reply that comes later is read.
+        If NS1.DataAvailable = False Then
+            TimerRead.Change(TimerMS, -1)
+            Exit Sub
+        End If
         ' The timer is stopped while Read runs so that ticks cannot overlap, then re-armed as a
         ' one-shot 30 ms later.
         TimerRead.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)

@@ -68,7 +68,7 @@ Public Class frmFileSelect
         SaveMode = False
         OpenFileDlg.Multiselect = True
         OpenFileDlg.InitialDirectory = mvarDefaultPath
-        OpenFileDlg.Title = Prompt
+        WindowTitle = Prompt
         DisplayOpenDialog()
 
         If Not Cancelled Then
@@ -142,9 +142,9 @@ Public Class frmFileSelect
 
         DisplaySaveDialog()
 
-        ' Re-shows the dialog by calling itself until the user cancels or picks a name for which
-        ' FileExists is false.
-        If Not Cancelled AndAlso ForbidExisting AndAlso cFile.FileExists(OutputFile) Then
+        ' Re-shows the dialog by calling itself until the user cancels or picks a file, in the
+        ' chosen folder, that does not exist.
+        If Not Cancelled AndAlso ForbidExisting AndAlso cFile.FileExists(PathPlusFilename) Then
             MsgBox("You cannot overwrite an existing file. Please try again.")
             GetOutputFile(Title, DefaultFile)
         End If

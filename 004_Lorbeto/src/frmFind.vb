@@ -70,8 +70,8 @@ Public Class frmFind
         On Error GoTo Err_Handler
 
         RaiseEvent DoReplace(cmbFind.Text, cmbReplace.Text, CaseSensitive)
-        cmbFind.Items.Add(cmbFind.Text)
-        cmbReplace.Items.Add(cmbReplace.Text)
+        cmbFind.Items.Insert(0, cmbFind.Text)
+        cmbReplace.Items.Insert(0, cmbReplace.Text)
 
         ClearSpares()
 
@@ -85,8 +85,8 @@ Err_Handler:
         On Error GoTo Err_Handler
 
         RaiseEvent DoReplaceAll(cmbFind.Text, cmbReplace.Text, CaseSensitive)
-        cmbFind.Items.Add(cmbFind.Text)
-        cmbReplace.Items.Add(cmbReplace.Text)
+        cmbFind.Items.Insert(0, cmbFind.Text)
+        cmbReplace.Items.Insert(0, cmbReplace.Text)
         Hide()
         Exit Sub
 Err_Handler:
@@ -110,8 +110,8 @@ Err_Handler:
         Resume Next
     End Function
     ''' <summary>
-    ''' Trims each drop-down list to its first ten entries. With 12 entries, index 10 is removed
-    ''' twice, leaving indices 0 to 9.
+    ''' Trims each drop-down list to its first ten entries, the newest, as each term is inserted
+    ''' first. With 12 entries, index 10 is removed twice, leaving indices 0 to 9.
     ''' </summary>
     Private Sub ClearSpares()
         Try
@@ -197,7 +197,7 @@ Err_Handler:
                 End If
 
                 RaiseEvent DoFind(cmbFind.Text, CaseSensitive)
-                cmbFind.Items.Add(cmbFind.Text)
+                cmbFind.Items.Insert(0, cmbFind.Text)
                 ClearSpares()
             End If
         Catch ex As Exception
@@ -209,7 +209,7 @@ Err_Handler:
         Try
             If cmbFind.Text <> "" Then
                 RaiseEvent DoPrevious(cmbFind.Text, CaseSensitive)
-                cmbFind.Items.Add(cmbFind.Text)
+                cmbFind.Items.Insert(0, cmbFind.Text)
                 ClearSpares()
             End If
         Catch ex As Exception

@@ -183,6 +183,9 @@ Friend Class frmGetDate
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         If DateApproved() Then
             Hide()
+        Else
+            ' The button's own DialogResult would close the dialog; an invalid date keeps it open.
+            DialogResult = Windows.Forms.DialogResult.None
         End If
 
     End Sub

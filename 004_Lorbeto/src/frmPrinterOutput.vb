@@ -106,7 +106,7 @@ Public Class frmPrinterOutput
     End Sub
 
     Public Sub SetPrinterName(ByVal PrinterName As String)
-        PrintDialog1.PrinterSettings.PrinterName = PrinterName
+        m_PrintDocument.PrinterSettings.PrinterName = PrinterName
     End Sub
 
     ' Initialize the dialog boxes.

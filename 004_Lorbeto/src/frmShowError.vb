@@ -30,6 +30,8 @@ Public Class frmShowError
         cLog = LoggingClass
         cFile = New clsFile(cLog)
         cHtml = New clsHtml(cLog)
+        cSubs = New clsSubs(cLog)
+        cHttp = New clsHttp(cLog)
         LangClass.TranslateForm(Me)
     End Sub
 
@@ -144,9 +146,9 @@ Public Class frmShowError
             sError.Append("Token=Lorbeto")
             sError.Append("&App=" + App.Title)
             sError.Append("&Ver=" & cSubs.AppVersion)
-            sError.Append("&OS=" & osInfo.fOSName)
-            ' User-typed values are URL-encoded so that an & or = in them cannot split the form
-            ' fields.
+            ' The OS name, the values the user typed and the log are URL-encoded so that an & or =
+            ' in them cannot split the form fields.
+            sError.Append("&OS=" & Web.HttpUtility.UrlEncode(osInfo.fOSName))
             sError.Append("&Email=" & Web.HttpUtility.UrlEncode(txtEmail.Text))
             sError.Append("&Name=" & Web.HttpUtility.UrlEncode(txtName.Text))
 
@@ -168,7 +170,7 @@ Public Class frmShowError
             ' Only the last 250000 characters are sent, so the newest entries are kept. For
             ' example, a 300000-character log drops its first 50000 characters.
             If sLog.Length > 250000 Then sLog = sLog.Substring(sLog.Length - 250000)
-            sError.Append("&Log=" & sLog)
+            sError.Append("&Log=" & Web.HttpUtility.UrlEncode(sLog))
             If cHttp.SubmitPOST(sURL, sError.ToString) Then
                 MsgBox("Error report submitted.")
             Else

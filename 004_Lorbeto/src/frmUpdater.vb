@@ -274,7 +274,7 @@ L0:
                 If bUpdateNeeded Then
                     Me.cmdCheckAgain.Enabled = True
                     Me.cmdShowDetail.Enabled = True
-                    cSettings.sSet("LastV2UpdateCheck", Now.Date)
+                    cSettings.sSet("UpdateCheckV2Last", Now.Date)
 
                     Me.lblUpdate.ForeColor = System.Drawing.Color.DarkGreen
                     Me.lblUpdate.Text = "Version " & UCase(sLatestVersion) & " is available!"
@@ -384,13 +384,11 @@ L0:
                 cFile.EraseFile(FullPath)
             Else
                 ' Simple test - a real zip file will be large than a web 404 page, if the filepath is wrong
-                If FileLen(FullPath) < 25000 Then
-                    cFile.LoadTextFile(FullPath, WholeFile, False)
-                    If InStr(1, WholeFile, "<HTML>", CompareMethod.Text) <> 0 Then
-                        ' We have a 404 page
-                        cFile.EraseFile(FullPath)
-                        Me.ShowStatus("Error - File not found on server.", True)
-                    End If
+                If FileLen(FullPath) < 25000 Then cFile.LoadTextFile(FullPath, WholeFile, False)
+                If InStr(1, WholeFile, "<HTML>", CompareMethod.Text) <> 0 Then
+                    ' We have a 404 page
+                    cFile.EraseFile(FullPath)
+                    Me.ShowStatus("Error - File not found on server.", True)
                 Else
                     cLog.AddAction("Download successful", "", "")
                     DownloadFile = True
