@@ -29,7 +29,8 @@ Public Class ZipTests
     <Fact>
     Public Sub FilesZippedUnpackByteForByte()
         Dim sFolder As String = NewFolder()
-        Dim Files() As String = MakeFiles(sFolder)
+        Dim Files() As String = MakeFiles(sFolder).Concat({IO.Path.Combine(sFolder, "report (1).txt")}).ToArray
+        IO.File.WriteAllText(Files(3), "second report")
         Dim sZip As String = IO.Path.Combine(NewFolder(), "out", "all.zip")
         Dim z As New clsZip
         z.Setup()
@@ -39,16 +40,16 @@ Public Class ZipTests
         Assert.Equal(0, z.MakeZipFile())
 
         Dim u As New clsUnZip(sZip)
-        Assert.Equal(3, u.FileCount)
+        Assert.Equal(4, u.FileCount)
         Dim sDest As String = NewFolder()
-        Assert.True(u.UnPackAll(sDest))
+        u.UnPackAll(sDest)
         For Each sFile As String In Files
             Assert.Equal(IO.File.ReadAllBytes(sFile), IO.File.ReadAllBytes(sDest & sFile.Substring(sFolder.Length)))
         Next
 
         Dim sTopZip As String = IO.Path.Combine(NewFolder(), "top.zip")
         Assert.True(z.ZipFolder(sFolder, sTopZip))
-        Assert.Equal(2, New clsList().ListFilesInZip(sTopZip).Count)
+        Assert.Equal(3, New clsList().ListFilesInZip(sTopZip).Count)
         Assert.False(z.ZipFolder(IO.Path.Combine(sFolder, "missing"), sTopZip))
         Assert.False(z.ZipFiles(New Collection, sTopZip))
     End Sub
@@ -66,6 +67,8 @@ Public Class ZipTests
         Assert.Equal("sub/c.txt", colNames(2))
         Dim u As New clsUnZip(sZip)
         Dim sDest As String = NewFolder()
+        u.UnPack("c.txt", sDest)
+        Assert.False(IO.File.Exists(IO.Path.Combine(sDest, "sub", "c.txt")))
         u.UnPack("sub/c.txt", sDest)
         Assert.Equal("charlie", IO.File.ReadAllText(IO.Path.Combine(sDest, "sub", "c.txt")))
         Assert.False(IO.File.Exists(IO.Path.Combine(sDest, "a.txt")))

@@ -170,9 +170,9 @@ Public Class clsUnZip
         If ZIPMode = ZIP_EXTRACT Then
             For f = 0 To strFile.Length - 1
                 If strFile(f) <> "" Then
-                    ' FastZip takes the name as a file filter pattern, not an exact entry name, so
-                    ' one call may extract more than one entry.
-                    ZipIn.ExtractZip(mZipFile, strDest, strFile(f))
+                    ' FastZip takes a file filter of regular expressions split at ";", so the name
+                    ' is escaped (";" with a backslash) and anchored: only that entry is unpacked.
+                    ZipIn.ExtractZip(mZipFile, strDest, "^" & Text.RegularExpressions.Regex.Escape(strFile(f)).Replace(";", "\;") & "$")
                 End If
             Next
         ElseIf ZIPMode = ZIP_TEST Then
