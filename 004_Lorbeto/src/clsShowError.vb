@@ -1,8 +1,8 @@
 Namespace Lorbeto
 ''' <summary>
 ''' Builds one message line of the form "Error N - description" and passes it to frmShowError,
-''' which adds " in Method of Type". Failures while building or showing the message go to the logger and are not
-''' rethrown, so callers can use these methods inside their own Catch blocks.
+''' which adds " in Method of Type". Failures while building or showing the message go to the
+''' logger and are not rethrown, so callers can use these methods inside their own Catch blocks.
 ''' </summary>
 Public Class clsShowError
     Private cLog As Lorbeto.clsLog
