@@ -16,10 +16,13 @@ Public Class LorbetoDialogTests
         Dim Answer = AnswerDialog("^Pick a day$", Nothing)
         Assert.Equal(#3/5/2024#, cGetDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
-        ' OK with an emptied field says "Invalid Date" and keeps the dialog open.
+        ' OK with an emptied field says "Invalid Date" and keeps the dialog open. The dialog owns
+        ' that message box, so it is disposed here: Mono's finalizer can't lay it out at exit.
+        Dim fDate As Object = Activator.CreateInstance(GetType(clsGetDate).Assembly.GetType("Lorbeto.frmGetDate"), cLog, New clsDateSubs(cLog))
         Answer = AnswerDialogs("^Pick a day$", "key ctrl+a BackSpace ; mousemove --window {w} 335 25 click 1", "^Lorbeto$", "key Return", "^Pick a day$", "key Escape")
-        Assert.Equal(0.0, cGetDate.GetDate("Pick a day", #3/5/2024#).ToOADate)
+        Assert.Equal(Date.MinValue, fDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
+        fDate.Dispose()
 
         Answer = AnswerDialogs("^Start Date$", "key Return", "^End Date$", "key Return", "^Lorbeto$", "key Return", "^Start Date$", "key Escape")
         Assert.False(cGetDate.GetStartAndEndDate(#5/10/2024#, #5/1/2024#))
