@@ -68,6 +68,7 @@ Public Class ZipTests
         Dim u As New clsUnZip(sZip)
         Dim sDest As String = NewFolder()
         u.UnPack("c.txt", sDest)
+        u.UnPack("SUB/C.TXT", sDest)
         Assert.False(IO.File.Exists(IO.Path.Combine(sDest, "sub", "c.txt")))
         u.UnPack("sub/c.txt", sDest)
         Assert.Equal("charlie", IO.File.ReadAllText(IO.Path.Combine(sDest, "sub", "c.txt")))

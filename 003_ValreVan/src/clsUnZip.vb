@@ -170,9 +170,10 @@ Public Class clsUnZip
         If ZIPMode = ZIP_EXTRACT Then
             For f = 0 To strFile.Length - 1
                 If strFile(f) <> "" Then
-                    ' FastZip takes a file filter of regular expressions split at ";", so the name
-                    ' is escaped (";" with a backslash) and anchored: only that entry is unpacked.
-                    ZipIn.ExtractZip(mZipFile, strDest, "^" & Text.RegularExpressions.Regex.Escape(strFile(f)).Replace(";", "\;") & "$")
+                    ' FastZip takes a file filter of case-blind regular expressions split at ";", so
+                    ' the name is escaped (";" with a backslash), anchored and matched with case:
+                    ' only that entry is unpacked.
+                    ZipIn.ExtractZip(mZipFile, strDest, "(?-i)^" & Text.RegularExpressions.Regex.Escape(strFile(f)).Replace(";", "\;") & "$")
                 End If
             Next
         ElseIf ZIPMode = ZIP_TEST Then
