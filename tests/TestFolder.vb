@@ -101,7 +101,7 @@ Friend Module ProgramRuns
     ''' file a test puts there makes Folder the program's DATAPATH.
     ''' </summary>
     Function StartProgram(ByVal Exe As String, ByVal Folder As String) As Process
-        Dim sBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim sBin As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         For Each sFile As String In IO.Directory.GetFiles(sBin, "*.dll").Concat({IO.Path.Combine(sBin, Exe)})
             IO.File.Copy(sFile, IO.Path.Combine(Folder, IO.Path.GetFileName(sFile)))
         Next
