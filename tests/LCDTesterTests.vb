@@ -33,15 +33,8 @@ Public Class LCDTesterTests
     ''' </summary>
     <Fact>
     Public Sub QuitSavesSettingsAndLogBesideTheProgram()
-        Dim sFolder As String = NewFolder()
+        Dim sFolder As String = RunAndQuit("LCDTester.exe", "^LCDTester by", 36)
         Dim sIni As String = IO.Path.Combine(sFolder, "LCDTester.ini")
-        IO.File.WriteAllText(sIni, "UpdateCheckV2AskedAboutAutoUpdates,TRUE" & vbCrLf & "UpdateCheckV2Frequency,0" & vbCrLf)
-        Using p As Process = StartProgram("LCDTester.exe", sFolder)
-            Dim sWindow As String = WaitForWindow("^LCDTester by")
-            Assert.NotEqual("", sWindow)
-            ClickMenu(sWindow, 15, 36)
-            Assert.True(p.WaitForExit(20000))
-        End Using
         ' A loaded TRUE is held as -1, so the value shows that the file was written again.
         Assert.Contains("UpdateCheckV2AskedAboutAutoUpdates,-1", IO.File.ReadAllText(sIni))
         Dim sLog As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "log.txt"))

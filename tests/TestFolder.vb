@@ -97,26 +97,28 @@ End Module
 
 Friend Module ProgramRuns
     ''' <summary>
-    ''' Starts a program of the test's folder under Mono from a copy in Folder, so the settings
-    ''' file a test puts there makes Folder the program's DATAPATH.
+    ''' Runs a program of the test's folder under Mono from a copy in a new folder, whose settings
+    ''' file (set not to ask about updates) makes that folder the program's DATAPATH; once its window
+    ''' shows, clicks File and then the Quit item at QuitY below the menu bar. Gives the folder.
     ''' </summary>
-    Function StartProgram(ByVal Exe As String, ByVal Folder As String) As Process
+    Function RunAndQuit(ByVal Exe As String, ByVal TitlePattern As String, ByVal QuitY As Integer) As String
+        Dim sFolder As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, IO.Path.ChangeExtension(Exe, "ini")), "UpdateCheckV2AskedAboutAutoUpdates,TRUE" & vbCrLf & "UpdateCheckV2Frequency,0" & vbCrLf)
         Dim sBin As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         For Each sFile As String In IO.Directory.GetFiles(sBin, "*.dll").Concat({IO.Path.Combine(sBin, Exe)})
-            IO.File.Copy(sFile, IO.Path.Combine(Folder, IO.Path.GetFileName(sFile)))
+            IO.File.Copy(sFile, IO.Path.Combine(sFolder, IO.Path.GetFileName(sFile)))
         Next
-        Return Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(Folder, Exe) & """") With {.UseShellExecute = False})
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(sFolder, Exe) & """") With {.UseShellExecute = False})
+            Dim sWindow As String = WaitForWindow(TitlePattern)
+            Xunit.Assert.NotEqual("", sWindow)
+            Threading.Thread.Sleep(1000)
+            RunXdotool("mousemove --window " & sWindow & " 15 12 click 1")
+            Threading.Thread.Sleep(1000)
+            RunXdotool("mousemove --window " & sWindow & " 30 " & CStr(QuitY) & " click 1")
+            Xunit.Assert.True(p.WaitForExit(20000))
+        End Using
+        Return sFolder
     End Function
-
-    ''' <summary>
-    ''' Clicks a menu (at X on the menu bar), then its item at ItemY below the bar.
-    ''' </summary>
-    Sub ClickMenu(ByVal Window As String, ByVal X As Integer, ByVal ItemY As Integer)
-        Threading.Thread.Sleep(1000)
-        RunXdotool("mousemove --window " & Window & " " & CStr(X) & " 12 click 1")
-        Threading.Thread.Sleep(1000)
-        RunXdotool("mousemove --window " & Window & " " & CStr(X + 15) & " " & CStr(ItemY) & " click 1")
-    End Sub
 End Module
 
 ''' <summary>

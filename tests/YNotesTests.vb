@@ -166,15 +166,8 @@ Public Class YNotesTests
     ''' </summary>
     <Fact>
     Public Sub StartBacksUpAndQuitStoresSettings()
-        Dim sFolder As String = NewFolder()
+        Dim sFolder As String = RunAndQuit("yNotes.exe", "^yNotes by Brightleaf Labs \(Unregistered Version\)$", 68)
         Dim sIni As String = IO.Path.Combine(sFolder, "yNotes.ini")
-        IO.File.WriteAllText(sIni, "UpdateCheckV2AskedAboutAutoUpdates,TRUE" & vbCrLf & "UpdateCheckV2Frequency,0" & vbCrLf)
-        Using p As Process = StartProgram("yNotes.exe", sFolder)
-            Dim sWindow As String = WaitForWindow("^yNotes by Brightleaf Labs \(Unregistered Version\)$")
-            Assert.NotEqual("", sWindow)
-            ClickMenu(sWindow, 15, 68)
-            Assert.True(p.WaitForExit(20000))
-        End Using
         Dim sBackup As String = IO.Path.Combine(sFolder, "Autobackups", Format(Now(), "ddd") & ".zip")
         Assert.Equal(New String() {"log.txt", "yNotes.ini"}, New ValreVan.clsList().ListFilesInZip(sBackup).Cast(Of String).OrderBy(Function(s) s).ToArray)
         Assert.Contains("MainWindowWidth", IO.File.ReadAllText(sIni))

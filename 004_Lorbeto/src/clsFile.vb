@@ -186,13 +186,7 @@ Public Class clsFile
     End Function
 
     Public Function ReadAsciiForced(ByVal Filename As String, ByRef Text As String) As Boolean
-        Try
-            Text = File.ReadAllText(Filename, Encoding.Default)
-            Return True
-        Catch ex As Exception
-            LogError(ex, Reflection.MethodBase.GetCurrentMethod)
-            Return False
-        End Try
+        Return ReadTextAuto(Filename, Text, False)
     End Function
 
     ''' <summary>
