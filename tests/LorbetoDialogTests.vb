@@ -16,11 +16,17 @@ Public Class LorbetoDialogTests
         Dim Answer = AnswerDialog("^Pick a day$", Nothing)
         Assert.Equal(#3/5/2024#, cGetDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
-        ' OK with an emptied field says "Invalid Date" and keeps the dialog open. The dialog owns
-        ' that message box, so it is disposed here: Mono's finalizer can't lay it out at exit.
-        Dim fDate As Object = Activator.CreateInstance(GetType(clsGetDate).Assembly.GetType("Lorbeto.frmGetDate"), cLog, New clsDateSubs(cLog))
-        Answer = AnswerDialogs("^Pick a day$", "key ctrl+a BackSpace ; mousemove --window {w} 335 25 click 1", "^Lorbeto$", "key Return", "^Pick a day$", "key Escape")
-        Assert.Equal(Date.MinValue, fDate.GetDate("Pick a day", #3/5/2024#))
+        ' OK with the day emptied says "Invalid Date" and keeps the dialog (shown again under Mono)
+        ' with the focus on the day, whose good value then returns. Day first (en-GB). The dialog
+        ' owns that message box, so it is disposed here: Mono's finalizer can't lay it out at exit.
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Dim cDayFirst As New clsDateSubs(cLog)
+        cDayFirst.SetupLocale()
+        Threading.Thread.CurrentThread.CurrentCulture = Culture
+        Dim fDate As Object = Activator.CreateInstance(GetType(clsGetDate).Assembly.GetType("Lorbeto.frmGetDate"), cLog, cDayFirst)
+        Answer = AnswerDialogs("^Pick a day$", "key ctrl+a BackSpace ; mousemove --window {w} 335 25 click 1", "^Lorbeto$", "key Return", "^Pick a day$", "type 07 ; key Return")
+        Assert.Equal(#3/7/2024#, fDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
         fDate.Dispose()
 

@@ -85,12 +85,13 @@ Friend Class frmGetDate
             Else
                 Title = OptionalTitle
             End If
-            ' DateOk is reset before each display; only Cancel sets it False and ends the loop
-            ' with Date.MinValue.
+            ' DateOk is reset before each display; a date that DateApproved refuses sets it False,
+            ' and a dialog that closed on it (Mono closes on OK all the same, reading Cancel) is
+            ' shown again with its fields as typed. Cancel and Escape end the loop with Date.MinValue.
             Do
                 DateOk = True
                 ShowDialog()
-                If DialogResult = Windows.Forms.DialogResult.Cancel Then
+                If DialogResult = Windows.Forms.DialogResult.Cancel AndAlso DateOk Then
                     DateOk = False
                     Exit Do
                 End If
@@ -129,6 +130,7 @@ Friend Class frmGetDate
         If e.KeyChar = Chr(Keys.Escape) Then
             'Escape key
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            DateOk = True
             e.Handled = True
             Hide()
             Exit Sub
@@ -176,6 +178,8 @@ Friend Class frmGetDate
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
+        ' A cancel ends GetDate's loop, even after a refused date.
+        DateOk = True
         Hide()
 
     End Sub
@@ -184,7 +188,8 @@ Friend Class frmGetDate
         If DateApproved() Then
             Hide()
         Else
-            ' The button's own DialogResult would close the dialog; an invalid date keeps it open.
+            ' An invalid date keeps the dialog open on Windows; under Mono the button's own
+            ' DialogResult closes it anyway, and GetDate shows it again.
             DialogResult = Windows.Forms.DialogResult.None
         End If
 
@@ -198,9 +203,11 @@ Friend Class frmGetDate
             ' 31/02/2023 becomes 3 March 2023; only empty or non-numeric text makes CInt throw and
             ' reject the entry.
             mvarEnteredDate = DateSerial(CInt(TxtYear.Text), CInt(TxtMonth.Text), CInt(txtDay.Text))
+            DateOk = True
             Return True
 
         Catch ex As Exception
+            DateOk = False
             MsgBox("Invalid Date")
             lblDate.Text = ""
             ' Focus returns to the day box whichever field order is in use.
