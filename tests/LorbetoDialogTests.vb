@@ -28,6 +28,12 @@ Public Class LorbetoDialogTests
         Answer = AnswerDialogs("^Pick a day$", "key ctrl+a BackSpace ; mousemove --window {w} 335 25 click 1", "^Lorbeto$", "key Return", "^Pick a day$", "type 07 ; key Return")
         Assert.Equal(#3/7/2024#, fDate.GetDate("Pick a day", #3/5/2024#))
         Answer.Wait()
+        ' A day past the month's end is refused, not carried into the next month.
+        Part(Of TextBox)(fDate, "txtDay").Text = "31"
+        Part(Of TextBox)(fDate, "TxtMonth").Text = "2"
+        Answer = AnswerDialog("^Lorbeto$", Nothing)
+        Assert.False(CallPrivate(fDate, "DateApproved"))
+        Answer.Wait()
         fDate.Dispose()
 
         Answer = AnswerDialogs("^Start Date$", "key Return", "^End Date$", "key Return", "^Lorbeto$", "key Return", "^Start Date$", "key Escape")
@@ -60,6 +66,8 @@ Public Class LorbetoDialogTests
         Assert.Equal(Color.White.ToArgb, Sample.GetPixel(1, 1).ToArgb)
         Assert.Empty(uc.Errors)
         f.Close()
+        Assert.Equal(Color.Black.ToArgb, cColours.Grey100.ToArgb)
+        Assert.Equal(Color.Black.ToArgb, New clsColours().Grey100.ToArgb)
     End Sub
 
     <Fact>
@@ -122,6 +130,13 @@ Public Class LorbetoDialogTests
         AddHandler Plain.PrintPage, Sub(s, e) PlainPages += 1
         Call New clsPrint().PrintText(Plain, String.Join(" ", Enumerable.Repeat("word", 4000)))
         Assert.True(PlainPages > 1)
+        ' Margins that leave no room for a line print one page and stop (the test cancels a runaway job).
+        PlainPages = 0
+        Dim Edge As Integer = (Plain.DefaultPageSettings.PaperSize.Height - 10) \ 2
+        Plain.DefaultPageSettings.Margins = New Printing.Margins(100, 100, Edge, Edge)
+        AddHandler Plain.PrintPage, Sub(s, e) e.Cancel = PlainPages > 5
+        Call New clsPrint().PrintText(Plain, "word")
+        Assert.Equal(1, PlainPages)
     End Sub
 
     <Fact>

@@ -22,6 +22,10 @@ Public Class LorbetoLibraryTests
         Assert.Equal("Hello World", cText.SentenceCase("hELLO wORLD"))
         Assert.Equal("""q""", cText.AddDoubleQuotes("q"))
         Assert.Equal("900150983cd24fb0d6963f7d28e17f72", cText.CalculateMD5Hash("abc").ToLower)
+        ' Only text inside a block changes; a block with no close, and text before the first, keep theirs.
+        Dim sBlocks As String = "x}a{x{x}x}"
+        Assert.True(cText.ReplaceWithinBlocks(sBlocks, "{", "}", "x", "y"))
+        Assert.Equal("x}a{x{y}x}", sBlocks)
     End Sub
 
     <Fact>
@@ -45,6 +49,14 @@ Public Class LorbetoLibraryTests
         cRTF.ReplaceAll("ab", "", True)
         Assert.Equal("", cRTF.txtMain.Text)
         Assert.Equal(2, cRTF.ReplaceCount)
+        cRTF.txtMain.Text = "Abab"
+        cRTF.ReplaceAll("ab", "x", False)
+        Assert.Equal("xx", cRTF.txtMain.Text)
+
+        ' Nested styles add up, through the highlight and alignment passes.
+        Dim Box As New RichTextBox With {.Rtf = cRTF.MarkupToRTF("[b]bold [i]both[/i][/b] [h1]lit[/h1]" & vbLf & "[c]centre")}
+        Box.Select(Box.Text.IndexOf("both"), 4)
+        Assert.Equal(FontStyle.Bold Or FontStyle.Italic, Box.SelectionFont.Style)
     End Sub
 
     <Fact>
@@ -84,6 +96,10 @@ Public Class LorbetoLibraryTests
         Dim colKeyed As New Collection From {{"v", "Key1"}}
         Assert.True(cCol.KeyUsedS(colKeyed, "key1"))
         Assert.False(cCol.KeyUsedS(colKeyed, "key2"))
+        colKeyed.Add("w")
+        colKeyed.Add("z", "Key3", 1)
+        Assert.Equal("Key3", cCol.GetKey(colKeyed, 1))
+        Assert.Equal("Key1", cCol.GetKey(colKeyed, 2))
     End Sub
 
     <Fact>
@@ -109,7 +125,7 @@ Public Class LorbetoLibraryTests
             Dim cDict As New clsDict
             Assert.False(cDict.LoadDict(IO.Path.Combine(sDict, "missing.txt")))
             Assert.False(cDict.Available)
-            cDict.LoadDict(IO.Path.Combine(sDict, "Custom.txt"))
+            Assert.True(cDict.LoadDict(IO.Path.Combine(sDict, "Custom.txt")))
             Assert.True(cDict.Available)
         Finally
             IO.Directory.Delete(sDict, True)
@@ -153,6 +169,24 @@ Public Class LorbetoLibraryTests
         Assert.Equal("Suchen", cLocalise.GetTranslation("Find"))
         Assert.Equal("Open", cLocalise.GetTranslation("Open"))
 
+        ' A form's classic menu and its own context menu.
+        cLang.SetLanguage("Deutsch")
+        Dim fMenus As New Form With {.Menu = New MainMenu({New MenuItem("&Exit", {New MenuItem("Find")})})}
+        fMenus.ContextMenuStrip = New ContextMenuStrip
+        fMenus.ContextMenuStrip.Items.Add("Find")
+        cLang.TranslateForm(fMenus)
+        Assert.Equal("Suchen", fMenus.Menu.MenuItems(0).MenuItems(0).Text)
+        Assert.Equal("&Beenden", fMenus.Menu.MenuItems(0).Text)
+        Assert.Equal("Suchen", fMenus.ContextMenuStrip.Items(0).Text)
+        cLang.RevertToEnglish()
+        Dim sMenuTemplate As String = IO.Path.Combine(sApp, "menus.txt")
+        cLang.FormToTemplateFile(New Form With {.Menu = New MainMenu({New MenuItem("File", {New MenuItem("Open")})})}, sMenuTemplate, True)
+        Assert.Contains("Open||", IO.File.ReadAllText(sMenuTemplate))
+        ' Without a template, the language files are left as they are.
+        Dim sGerman As String = IO.File.ReadAllText(IO.Path.Combine(sLanguages, "german.txt"))
+        cLang.ForceConformLanguageFiles()
+        Assert.Equal(sGerman, IO.File.ReadAllText(IO.Path.Combine(sLanguages, "german.txt")))
+
         Dim cNone As New clsLang(cLog, NewFolder())
         Assert.Equal(0, cNone.LanguageCount)
         Assert.Equal("Find", cNone.GetTranslation("Find"))
@@ -174,6 +208,9 @@ Public Class LorbetoLibraryTests
             Assert.True(cInternet.DownloadFile(cSettings, "http://www.vendor.example/page.txt", sFile, False))
             Assert.Equal("served text", IO.File.ReadAllText(sFile))
             Assert.Equal("", cInternet.DownloadToString(cSettings, "http://www.vendor.example/none.txt"))
+            ' A direct connection no longer goes through the proxy set before.
+            cSettings.sSet("ProxyType", 1)
+            Assert.Equal("", cInternet.DownloadToString(cSettings, "http://www.vendor.example/page.txt"))
             Dim cWww As New clsWww(cLog)
             Assert.Equal("http://www.vendor.example/versions/ProgBeta_current.txt", cWww.GenVersionLink("Prog", True))
             Assert.Equal("http://a.example/b", cWww.CombineAndCleanURL(" http://a.exa mple/b" & vbCrLf))

@@ -69,6 +69,12 @@ Public Class YNotesTests
         Part(Of TextBox)(Note, "txtMain").Text = "edited text"
         Part(Of Button)(Note, "Button1").PerformClick()
         Assert.Equal("edited text", Saved().ItemByIndex(1).DescText)
+        ' A shutdown saves the note and lets it close.
+        Part(Of TextBox)(Note, "txtMain").Text = "at shutdown"
+        Dim Shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        CallPrivate(Note, "frmNote_FormClosing", Note, Shutdown)
+        Assert.False(Shutdown.Cancel)
+        Assert.Equal("at shutdown", Saved().ItemByIndex(1).DescText)
     End Sub
 
     <Fact>
@@ -131,7 +137,9 @@ Public Class YNotesTests
         Resized.Height = 300
         cNotes.AddItem(Resized)
         cNotes.AddItem(Item)
-        cNotes.SaveDB(DATA_FILE)
+        Assert.True(cNotes.SaveDB(DATA_FILE))
+        Assert.True(New clsItems().LoadDB(DATA_FILE))
+        Assert.False(New clsItems().LoadDB(DATA_FILE & ".none"))
         Assert.Equal({300, 60}, Saved().Cast(Of clsItem).Select(Function(i) i.Height).ToArray)
     End Sub
 

@@ -46,6 +46,8 @@ Public Class ZipTests
         For Each sFile As String In Files
             Assert.Equal(IO.File.ReadAllBytes(sFile), IO.File.ReadAllBytes(sDest & sFile.Substring(sFolder.Length)))
         Next
+        ' Listing the archive leaves it free to be written again.
+        Assert.Equal(0, z.MakeZipFile())
 
         Dim sTopZip As String = IO.Path.Combine(NewFolder(), "top.zip")
         Assert.True(z.ZipFolder(sFolder, sTopZip))
@@ -81,7 +83,9 @@ Public Class ZipTests
         Dim Files() As String = MakeFiles(sFolder)
         Dim sZip As String = IO.Path.Combine(NewFolder(), "s.zip")
         Dim z As New clsZip With {.RootDirectory = sFolder}
-        Dim colFiles As New Collection From {Files(0), Files(2)}
+        Dim sWide As String = IO.Path.Combine(sFolder, "wide.txt")
+        IO.File.WriteAllText(sWide, New String("é"c, 2000) & "end")
+        Dim colFiles As New Collection From {Files(0), Files(2), sWide}
         Assert.True(z.ZipFiles(colFiles, sZip))
         Assert.Equal("charlie", New clsUnzipToString().UnzipToString(sZip, "C.TXT"))
         Assert.Equal("", New clsUnzipToString().UnzipToString(sZip, "none.txt"))
@@ -92,6 +96,10 @@ Public Class ZipTests
         Dim sText As String = ""
         Assert.True(s.ReadNextEntryToString(sText, False))
         Assert.Equal("alpha text", sText)
+        s.NextEntry()
+        Assert.Equal("wide.txt", s.NextEntry.Name)
+        Assert.True(s.ReadNextEntryToString(sText, True))
+        Assert.Equal(New String("é"c, 2000) & "end", sText)
         s.CloseZip()
         Assert.Null(s.NextEntry)
     End Sub
@@ -126,6 +134,10 @@ Public Class ZipTests
         up.CloseZip()
         Assert.Equal(2, New clsList().ListFilesInZip(sZip).Count)
         Assert.Equal("changed", New clsUnzipToString().UnzipToString(sZip, "a.txt"))
+        ' The same object then makes another archive that isn't there yet.
+        Dim sNewZip As String = IO.Path.Combine(NewFolder(), "u2.zip")
+        Assert.True(up.AddOrUpdateMultipleFiles(sNewZip, sFolder, New Collection From {"a.txt"}))
+        Assert.Equal(1, New clsList().ListFilesInZip(sNewZip).Count)
     End Sub
 
     <Fact>

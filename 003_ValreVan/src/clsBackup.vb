@@ -13,8 +13,9 @@ Public Class clsBackup
         Dim zz As New clsZip
         Dim ctr As Integer
         Dim RootFolder As String
+        Dim iResult As Integer = 1
         ' After logging, Resume Next continues at the following statement, so one failing
-        ' AddSingleFile skips only that file.
+        ' AddSingleFile skips only that file, and a MakeZipFile that throws leaves iResult at 1.
         On Error GoTo Err_BackupToZip
         ' Exits with the default False and leaves LatestBackupFile unchanged.
         If SourceFilesWithPaths.Count = 0 Then Exit Function
@@ -27,7 +28,8 @@ Public Class clsBackup
             zz.AddSingleFile(SourceFilesWithPaths.Item(ctr))
         Next
         ' A result of 0 means success. Only then is LatestBackupFile updated.
-        If zz.MakeZipFile() = 0 Then
+        iResult = zz.MakeZipFile()
+        If iResult = 0 Then
             BackupToZip = True
             mvarLatestBackupFile = ZipFilename
         Else

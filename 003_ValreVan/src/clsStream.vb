@@ -47,6 +47,9 @@ Public Class clsStream
     Public Function ReadNextEntryToString(ByRef strData As String, ByVal asUnicode As Boolean) As Boolean
         Dim ReadBytes() As Byte
         Dim BytesRead As Integer = 2048
+        ' The decoder keeps the bytes of a character split between two reads until the next read.
+        Dim oDecoder As System.Text.Decoder = New System.Text.UTF8Encoding().GetDecoder
+        Dim ReadChars(BytesRead + 1) As Char
 
         ReadNextEntryToString = False
         strData = ""
@@ -60,7 +63,7 @@ Public Class clsStream
             BytesRead = strmZipInputStream.Read(ReadBytes, 0, ReadBytes.Length)
             While BytesRead > 0
                 If asUnicode Then
-                    strBuildString.Append(New System.Text.UTF8Encoding().GetString(ReadBytes, 0, BytesRead))
+                    strBuildString.Append(ReadChars, 0, oDecoder.GetChars(ReadBytes, 0, BytesRead, ReadChars, 0))
                 Else
                     strBuildString.Append(New System.Text.ASCIIEncoding().GetString(ReadBytes, 0, BytesRead))
                 End If

@@ -152,6 +152,7 @@ Public Class clsUnZip
                 End If
             Next
         End If
+        zCol.Close()
 
     End Sub
 

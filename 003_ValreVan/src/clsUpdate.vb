@@ -11,6 +11,8 @@ Public Class clsUpdate
     ''' Returns False when no ZipFile object exists after the attempt.
     ''' </summary>
     Public Function OpenZip(ByVal ZipfileWithPath As String) As Boolean
+        ' Cleared first, so a closed object from an earlier call does not count as open.
+        ZipFileO = Nothing
         Try
             ZipFileO = New Zip.ZipFile(ZipfileWithPath)
         Catch ex As Exception

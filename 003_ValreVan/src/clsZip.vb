@@ -127,6 +127,7 @@ Public Class clsZip
         Dim sourcefile As ZipEntry
         Dim destinationfilename As String = ""
         Dim sourcefilename As String = ""
+        Dim instream As FileStream = Nothing
 
         ' Returns False, the default, without creating a file.
         If TargetZip.Length = 0 Then
@@ -151,7 +152,6 @@ Public Class clsZip
             zipstream = New ZipOutputStream(File.Create(TargetZip))
             ' 9 is the highest compression level.
             zipstream.SetLevel(9)
-            Dim instream As FileStream
             For Each sourcefilename In colFilesWithPaths
                 ' a) Get the name of the file to add
                 i += 1
@@ -188,6 +188,8 @@ Public Class clsZip
         Catch e As Exception
             result = False
             clsShared.cLog.AddAction(e, MethodInfo.GetCurrentMethod())
+            ' A source file that failed while open is released.
+            If Not instream Is Nothing Then instream.Close()
             ' The archive is finished and closed even after a failure, so whatever entries
             ' were written are kept and the target file is released.
             If Not zipstream Is Nothing Then
@@ -210,13 +212,14 @@ Public Class clsZip
     End Function
 
     Public Function AddFileToZip(ExistingZipfile As String, FileToZip As String) As Boolean
+        Dim zipper As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Try
             If Not clsShared.cFile.FileExists(ExistingZipfile) Then
                 ' When there is no archive yet, this goes through Zip, which resets the file
                 ' list and zip name.
                 Return Zip(ExistingZipfile, FileToZip)
             End If
-            Dim zipper As New ICSharpCode.SharpZipLib.Zip.ZipFile(ExistingZipfile)
+            zipper = New ICSharpCode.SharpZipLib.Zip.ZipFile(ExistingZipfile)
             ' Names are made relative to the archive's own folder here, unlike a new archive
             ' made through Zip, which uses RootDirectory.
             zipper.NameTransform = New ICSharpCode.SharpZipLib.Zip.ZipNameTransform(clsShared.cFile.PathOnly(ExistingZipfile))
@@ -229,6 +232,8 @@ Public Class clsZip
             Return True
         Catch ex As Exception
             clsShared.cLog.AddAction(ex, Reflection.MethodInfo.GetCurrentMethod())
+            ' A failed update still releases the archive.
+            If Not zipper Is Nothing Then zipper.Close()
             Return False
         End Try
     End Function

@@ -38,7 +38,7 @@ Public Class cColours
   ' ------------------------------------------
   ' Greyscale Users
   ' ------------------------------------------
-  Public Shared Grey100 As Color = Color.FromArgb(240, 0, 0)
+  Public Shared Grey100 As Color = Color.FromArgb(0, 0, 0)
   ''' <summary>
   ''' From here down to Grey0, the channel value is roughly 255 × (100 − N) / 100, so a higher N is
   ''' darker. For example, Grey50 is 128, Grey75 is 63 and Grey0 is white.

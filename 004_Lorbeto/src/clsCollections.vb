@@ -129,10 +129,13 @@ Public Class clsCollections
   End Function
 
   Public Function GetKey(ByVal col As Collection, ByVal index As Integer) As String
-    ' Reads a private field of Collection by reflection. If the runtime lacks that field, GetField
-    ' returns Nothing and this throws. The index is 1-based, and ElementAt throws when it is out
-    ' of range.
-    Return CType(GetType(Collection).GetField("m_KeyedNodesHash", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(col).Keys, IEnumerable(Of String)).ElementAt(index - 1)
+    ' Reads private members of Collection by reflection: the node at the item's place in its list,
+    ' and that node's key, Nothing for an item added without one. If the runtime lacks them, this
+    ' throws. The index is 1-based, and the list throws when it is out of range.
+    Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+    Dim oList As Object = GetType(Collection).GetField("m_ItemsList", Flags).GetValue(col)
+    Dim oNode As Object = oList.GetType.GetProperty("Item", Flags).GetValue(oList, New Object() {index - 1})
+    Return CStr(oNode.GetType.GetField("m_Key", Flags).GetValue(oNode))
   End Function
 
 End Class

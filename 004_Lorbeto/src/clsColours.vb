@@ -32,7 +32,7 @@ Public Class clsColours
     Public DarkGreenInk As Color = Color.FromArgb(0, 128, 0)
     Public PaleGreenInk As Color = Color.FromArgb(128, 255, 128)
 
-    Public Grey100 As Color = Color.FromArgb(&HF0, 0, 0)
+    Public Grey100 As Color = Color.FromArgb(0, 0, 0)
     ''' <summary>
     ''' Here the number falls as the shade lightens: Grey50 is 128 in each channel and Grey0 is
     ''' white.

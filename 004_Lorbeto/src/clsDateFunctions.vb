@@ -101,9 +101,9 @@ Public Class clsDateFunctions
         'Set up date field order
         DetectDMYFields()
 
-        ' Any decimal separator other than "." sets this. The separator is read from the UI
-        ' culture, while dates use CurrentCulture.
-        If CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator = "." Then
+        ' Any decimal separator other than "." sets this. The separator is read from the
+        ' formatting culture, as dates are.
+        If CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator = "." Then
             ' comma is thousand separator
             CommaThousandSeparator = False
         Else
@@ -191,7 +191,7 @@ Public Class clsDateFunctions
                 mvarDayField = 3
                 ' Day is at the end
                 ' Month is in the middle
-            ElseIf lngMonth < lngDay Then
+            ElseIf lngMonth > lngDay Then
                 mvarMonthField = 3
                 mvarDayField = 2
             End If

@@ -149,7 +149,7 @@ Public Class clsDateSubs
                     mvarMonthField = 2
                     mvarDayField = 3
                 Else
-                    If MonthLoc < DayLoc Then
+                    If MonthLoc > DayLoc Then
                         mvarMonthField = 3
                         mvarDayField = 2
                     End If

@@ -39,7 +39,8 @@ Public Class clsDelay
     Private sLastEventTime As Single
 
     Public Sub RegularDoEvents()
-        If (DateAndTime.Timer > sLastEventTime) Then
+        ' A Timer below the last run's time has passed midnight, when Timer starts again at 0.
+        If (DateAndTime.Timer > sLastEventTime) Or (DateAndTime.Timer < sLastEventTime - 0.3) Then
             Application.DoEvents()
             ' Message processing then runs at most once every 0.3 s.
             sLastEventTime = CSng(DateAndTime.Timer + 0.3)

@@ -55,6 +55,7 @@ Public Class clsDict
         If LastWord > 0 Then
             cLog.AddAction("Loaded dictionary '" & Filename & "' with " & CStr(LastWord) & " words.")
             Available = True
+            LoadDict = True
         End If
     End Function
 

@@ -230,9 +230,9 @@ Public Class clsFileSel
             If Not oSelect.Cancelled Then
                 GetOutputFilename = IO.Path.Combine(oSelect.SelectedPath, oSelect.OutputFile)
                 ' The extension is appended only when the pattern names one other than "*" and
-                ' there is no dot anywhere in the combined path.
+                ' there is no dot in the file name; a dot in the folder does not count.
                 If Not cFile.ExtOnly(Filepattern) = "*" Then
-                    If InStr(1, GetOutputFilename, ".") = 0 Then
+                    If InStr(1, oSelect.OutputFile, ".") = 0 Then
                         GetOutputFilename &= "." & cFile.ExtOnly(Filepattern)
                     End If
                 End If

@@ -15,6 +15,7 @@ Public Class clsGetDate
       ' On cancel, returns OA date zero (30 Dec 1899), which callers can test with ToOADate = 0.
       GetDate = Date.FromOADate(0)
     End If
+    fm.Dispose()
 
   End Function
 
@@ -27,6 +28,7 @@ Public Class clsGetDate
     Else
       GetRange = False
     End If
+    fmRange.Dispose()
 
   End Function
 
@@ -44,23 +46,24 @@ Public Class clsGetDate
       If StartDate.ToOADate = 0 Then StartDate = Now.Date
       If EndDate.ToOADate = 0 Then EndDate = Now.Date
 
-      Dim fm As New frmGetDate(cLog, cDateSubs)
+      Using fm As New frmGetDate(cLog, cDateSubs)
 
-      ' Both dialogs repeat until the end is not before the start; equal dates are accepted, and
-      ' the last entries become the next defaults.
-      Do
-        With fm
-          .DefaultDate = StartDate
-          StartDate = .GetDate(StartTitle, Date.MinValue)
-          If .DialogResult = DialogResult.Cancel Then Exit Function
+        ' Both dialogs repeat until the end is not before the start; equal dates are accepted, and
+        ' the last entries become the next defaults.
+        Do
+          With fm
+            .DefaultDate = StartDate
+            StartDate = .GetDate(StartTitle, Date.MinValue)
+            If .DialogResult = DialogResult.Cancel Then Exit Function
 
-          .DefaultDate = EndDate
-          EndDate = .GetDate(EndTitle, Date.MinValue)
-          If .DialogResult = DialogResult.Cancel Then Exit Function
+            .DefaultDate = EndDate
+            EndDate = .GetDate(EndTitle, Date.MinValue)
+            If .DialogResult = DialogResult.Cancel Then Exit Function
 
-          If EndDate < StartDate Then MsgBox("Start date must be earlier than end date")
-        End With
-      Loop Until EndDate >= StartDate
+            If EndDate < StartDate Then MsgBox("Start date must be earlier than end date")
+          End With
+        Loop Until EndDate >= StartDate
+      End Using
 
       GetStartAndEndDate = True
     Catch ex As Exception

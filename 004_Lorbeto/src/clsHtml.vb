@@ -274,13 +274,13 @@ Public Class clsHtml
 
             TrimHeadTags(StringToConvert)
             ConvertBR(StringToConvert)
-            HTMLToChar(StringToConvert)
-            HTMLConstToChar(StringToConvert)
             ' The tags must be mapped to formatting codes before StripHTML runs, because StripHTML
             ' would otherwise delete them.
             ConvertToyBook1Formatting(StringToConvert)
-            ' take out HTML tags
+            ' take out HTML tags, then decode the entities, so escaped angle brackets stay as text
             StripHTML(StringToConvert)
+            HTMLToChar(StringToConvert)
+            HTMLConstToChar(StringToConvert)
             ' replace empty para markers
             StringToConvert = Replace(StringToConvert, vbCr & vbCr, vbCrLf, , , CompareMethod.Binary)
             StringToConvert = Replace(StringToConvert, vbLF & vbLF, vbCrLf, , , CompareMethod.Binary)
@@ -296,12 +296,12 @@ Public Class clsHtml
         Try
             TrimHeadTags(StringToConvert)
             ConvertBR(StringToConvert)
+
+            ' take out HTML tags, before the entities are decoded, so an escaped "&lt;b&gt;" stays
+            ' as text
+            StripHTML(StringToConvert)
             HTMLToChar(StringToConvert)
             HTMLConstToChar(StringToConvert)
-
-
-            ' take out HTML tags
-            StripHTML(StringToConvert)
             ' replace empty para markers
             StringToConvert = Replace(StringToConvert, vbCr & vbCr, vbCrLf, , , CompareMethod.Binary)
             StringToConvert = Replace(StringToConvert, vbLF & vbLF, vbCrLf, , , CompareMethod.Binary)

@@ -83,13 +83,15 @@ Public Class clsInternet
 
     Catch ex As Exception
       cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+      ' A response that failed partway is released here; closing it closes its stream.
+      If response IsNot Nothing Then response.Close()
     End Try
 
   End Function
 
   ''' <summary>
-  ''' Any ProxyType other than 0 or 1 counts as named. Direct and default types leave
-  ''' DefaultWebProxy as it is, so a named proxy set earlier stays in effect for the process.
+  ''' Any ProxyType other than 0 or 1 counts as named. The direct type turns every proxy off; the
+  ''' default type leaves DefaultWebProxy as it is.
   ''' </summary>
   Private Sub ApplyProxy(cSettings As clsSettings)
 
@@ -103,13 +105,16 @@ Public Class clsInternet
       If ProxyServer <> "" Then
         'Add a named proxy.
         Try
-          ' A blank or non-numeric port makes CInt throw; the empty Catch then leaves the current
-          ' proxy unchanged.
+          ' A blank or non-numeric port makes CInt throw; the Catch logs it and leaves the
+          ' current proxy unchanged.
           System.Net.WebRequest.DefaultWebProxy = _
             New System.Net.WebProxy(ProxyServer, CInt(ProxyPort))
-        Catch
+        Catch ex As Exception
+          cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod)
         End Try
       End If
+    ElseIf ProxyType = icDirect Then
+      System.Net.WebRequest.DefaultWebProxy = Nothing
     End If
 
   End Sub

@@ -133,6 +133,7 @@ Public Class clsLang
             Next
             If aForm.Menu IsNot Nothing Then TranslateMenu(CType(aForm.Menu, MainMenu))
             If aForm.MainMenuStrip IsNot Nothing Then TranslateMenu(CType(aForm.MainMenuStrip, MenuStrip))
+            If aForm.ContextMenuStrip IsNot Nothing Then TranslateMenu(aForm.ContextMenuStrip)
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
         End Try
@@ -182,10 +183,14 @@ Public Class clsLang
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
         End Try
     End Sub
-    Private Sub TranslateMenu(ByVal Menu As MainMenu)
+    ''' <summary>
+    ''' A classic main menu holds MenuItems, each with its own MenuItems.
+    ''' </summary>
+    Private Sub TranslateMenu(ByVal Menu As Menu)
         Try
-            For Each MS As ToolStripMenuItem In Menu.MenuItems
-                TranslateToolStripItem(MS)
+            For Each MS As MenuItem In Menu.MenuItems
+                MS.Text = GetTranslation(MS.Text)
+                TranslateMenu(MS)
             Next
         Catch ex As Exception
 
@@ -194,8 +199,8 @@ Public Class clsLang
 
     Private Sub TranslateMenu(ByVal Menu As MenuStrip)
         Try
-            For Each TS As ToolStripMenuItem In Menu.Items
-                TranslateToolStripItem(TS)
+            For Each TS As Object In Menu.Items
+                If TypeOf TS Is ToolStripMenuItem Then TranslateToolStripItem(CType(TS, ToolStripMenuItem))
             Next
         Catch ex As Exception
 
@@ -647,10 +652,13 @@ Public Class clsLang
         Return Str
     End Function
 
-    Private Sub MenuToTemplate(ByVal Menu As MainMenu, ByRef colStrings As Collection)
+    Private Sub MenuToTemplate(ByVal Menu As Menu, ByRef colStrings As Collection)
         Try
-            For Each MS As ToolStripMenuItem In Menu.MenuItems
-                ToolStripItemToTemplate(MS, colStrings)
+            ' A classic menu's separators are MenuItems with the text "-", and are skipped.
+            For Each MS As MenuItem In Menu.MenuItems
+                Dim str As String = FilterString(MS.Text.Trim)
+                If str <> "" AndAlso str <> "-" AndAlso colStrings.Contains(str) = False Then colStrings.Add(str, str)
+                MenuToTemplate(MS, colStrings)
             Next
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -660,8 +668,8 @@ Public Class clsLang
     Private Sub MenuToTemplate(ByVal Menu As MenuStrip, ByRef colStrings As Collection)
         Try
 
-            For Each TS As ToolStripMenuItem In Menu.Items
-                ToolStripItemToTemplate(TS, colStrings)
+            For Each TS As Object In Menu.Items
+                If TypeOf TS Is ToolStripMenuItem Then ToolStripItemToTemplate(CType(TS, ToolStripMenuItem), colStrings)
             Next
 
         Catch ex As Exception
@@ -755,8 +763,8 @@ Public Class clsLang
         Try
             'populate list of languages
             Dim FilePath As String = System.IO.Path.Combine(LanguagesFolder, "Template.txt")
-            ' Template.txt is always read as ASCII.
-            cFile.ReadAsciiForced(FilePath, TextFile)
+            ' Template.txt is always read as ASCII. Without it no language file is rewritten.
+            If Not cFile.ReadAsciiForced(FilePath, TextFile) Then Exit Sub
             Dim TextLines() As String = cText.TextStringToArray(TextFile)
             Dim intLine As Integer = 0
 

@@ -22,20 +22,21 @@ Public Class clsPassword
         GetPassword = ""
 
         Try
-            Dim frmPassword As New frmPassword(AllowRemember, Prompt)
-            With frmPassword
-                .lblPrompt.Text = Prompt
-                .txtPW.Text = DefaultPW
-                .ShowDialog()
-                Cancelled = .Cancelled
+            Using frmPassword As New frmPassword(AllowRemember, Prompt)
+                With frmPassword
+                    .lblPrompt.Text = Prompt
+                    .txtPW.Text = DefaultPW
+                    .ShowDialog()
+                    Cancelled = .Cancelled
 
-                If Cancelled Then Exit Function
+                    If Cancelled Then Exit Function
 
-                GetPassword = .txtPW.Text
+                    GetPassword = .txtPW.Text
 
-                Remember = .Remember
+                    Remember = .Remember
 
-            End With
+                End With
+            End Using
 
         Catch ex As Exception
             ' If the dialog fails before it closes, Cancelled also keeps the caller's value.

@@ -269,7 +269,9 @@ Public Class clsPicBox
     Public Sub Cls()
 
         ' The new bitmap takes the picture box's current size and is not painted with Backcolor;
-        ' CurrentX and CurrentY are unchanged. G draws on the new bitmap from here on.
+        ' CurrentX and CurrentY are unchanged. G draws on the new bitmap from here on, and the old
+        ' one is released once the box shows the new one.
+        Dim OldB As Bitmap = B
         CreateB()
         G.Dispose()
         G = Graphics.FromImage(B)
@@ -277,6 +279,7 @@ Public Class clsPicBox
         G.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
 
         PictureBox1.Image = B
+        If OldB IsNot Nothing AndAlso OldB IsNot B Then OldB.Dispose()
 
     End Sub
 
@@ -415,13 +418,19 @@ Public Class clsPicBox
                 ' Box takes priority over Filled, so with both set only the outline is drawn;
                 ' width and height are the coordinate differences, so X2 and Y2 are expected to be
                 ' the larger values.
-                G.DrawRectangle(New Pen(LineColour), X1, Y1, X2 - X1, Y2 - Y1)
+                Using oPen As New Pen(LineColour)
+                    G.DrawRectangle(oPen, X1, Y1, X2 - X1, Y2 - Y1)
+                End Using
             ElseIf Filled Then
                 ' Filled rectangles use FillColor and ignore LineColour.
-                G.FillRectangle(New SolidBrush(mvarFillColor), X1, Y1, X2 - X1, Y2 - Y1)
+                Using oBrush As New SolidBrush(mvarFillColor)
+                    G.FillRectangle(oBrush, X1, Y1, X2 - X1, Y2 - Y1)
+                End Using
             Else
                 ' Every pen here is one pixel wide; DrawWidth is not applied.
-                G.DrawLine(New Pen(LineColour), X1, Y1, X2, Y2)
+                Using oPen As New Pen(LineColour)
+                    G.DrawLine(oPen, X1, Y1, X2, Y2)
+                End Using
             End If
         Catch ex As Exception
             ' Drawing errors are ignored without a message.

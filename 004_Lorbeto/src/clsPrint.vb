@@ -94,8 +94,11 @@ Public Class clsPrint
         ' Increase current char count by number printed
         c = c + CharsFitPage
 
-        ' That is, if haven't printed the whole string...
-        If c < sText.Length Then
+        fmt.Dispose()
+
+        ' That is, if haven't printed the whole string... A page that fits no character ends the
+        ' job, or it would print blank pages for ever.
+        If c < sText.Length AndAlso CharsFitPage > 0 Then
             delay.DoEvents()
             ' HasMorePages makes PrintPage run again, continuing from c.
             e.HasMorePages = True

@@ -284,8 +284,9 @@ Public Class clsProgress
         Static i As Single
 
         ' The stored time starts at 0, so the first call always draws. This check sits outside the
-        ' Try, and a skipped call neither draws nor moves the window.
-        If ForceShow = False And (DateAndTime.Timer < i) Then Exit Sub
+        ' Try, and a skipped call neither draws nor moves the window. A Timer below the window's
+        ' start has passed midnight, and draws.
+        If ForceShow = False And (DateAndTime.Timer < i) And (DateAndTime.Timer >= i - 0.15) Then Exit Sub
 
         ' The window is restarted before drawing, so even a draw that fails delays the next
         ' unforced call.
@@ -340,10 +341,15 @@ Public Class clsProgress
             ' bitmap edge, and the text reads 150%. A zero maximum is treated as 1, so 0 of 0
             ' shows an empty bar and 5 of 0 reads 500%.
             If percent > 0 Then
-                trGraph.FillRectangle(New SolidBrush(BarColour), 0, 0, BW, Pic1.Height)
+                Using oBrush As New SolidBrush(BarColour)
+                    trGraph.FillRectangle(oBrush, 0, 0, BW, Pic1.Height)
+                End Using
             End If
 
+            ' The bar drawn last time is released once the new one replaces it.
+            Dim OldImage As Image = Pic1.BackgroundImage
             Pic1.BackgroundImage = b
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             ' Disposing the Graphics does not dispose the bitmap, which the box keeps using as its
             ' background.
             trGraph.Dispose()

@@ -333,7 +333,6 @@ Public Class clsRTF
                     iStart = InStr(iStart + 1, RTF.Text, strOpenTag)
                 Loop
                 RTF.Rtf = RTF.Rtf.Replace(strOpenTag, "")
-                RTF.Text = RTF.Text
             End If
         Next
     End Sub
@@ -366,7 +365,6 @@ Public Class clsRTF
                     Loop
                     RTF.Rtf = RTF.Rtf.Replace(strOpenTag, "")
                     RTF.Rtf = RTF.Rtf.Replace(strCloseTag, "")
-                    RTF.Text = RTF.Text
                 End If
             Next
         Next
@@ -386,7 +384,10 @@ Public Class clsRTF
                     ' to, but not including, the close tag. In "x[b]ab[/b]", iStart is 2 and iEnd
                     ' is 7, which selects the 5 characters "[b]ab".
                     RTF.Select(iStart - 1, iEnd - iStart)
-                    RTF.SelectionFont = New Font(RTF.Font, CType(RTF.Font.Style + Style, FontStyle))
+                    ' The style is added to the selection's own font, so nested tags keep both
+                    ' styles; a selection in several fonts takes the box's font.
+                    Dim oFont As Font = If(RTF.SelectionFont, RTF.Font)
+                    RTF.SelectionFont = New Font(oFont, oFont.Style Or Style)
                 End If
                 ' Searches from one past the current tag so the same tag is not found again.
                 iStart = InStr(iStart + 1, RTF.Text, strOpenTag)
@@ -469,7 +470,7 @@ Public Class clsRTF
         'appends text to current text with RTFmodifications
         'no highlight
         Try
-            txtMain.Select(txtMain.Text.Length - 1, 0)
+            txtMain.Select(txtMain.Text.Length, 0)
             'move caret to the end of the current text
 
             txtMain.SelectedRtf = strRTF
@@ -484,7 +485,7 @@ Public Class clsRTF
     Public Sub AppendPlainTextCentered(ByVal strPlainText As String)
         ' appends text to end of existing. Highlights new insert
         Try
-            txtMain.Select(txtMain.Text.Length - 1, 0)
+            txtMain.Select(txtMain.Text.Length, 0)
             'move caret to the end of the current text
             Dim iStart As Integer = txtMain.SelectionStart
             txtMain.SelectedText = strPlainText
@@ -549,8 +550,9 @@ Public Class clsRTF
                 lngReplaceLen = Len(ReplaceWith)
 
                 Do While CursorLoc > 0
-                    ' InStr positions are 1-based; ReplaceAt takes a 0-based index.
-                    ReplaceAt(CursorLoc - 1, SearchString, ReplaceWith)
+                    ' InStr positions are 1-based; ReplaceAt takes a 0-based index. The text found
+                    ' is passed as it stands, so a match in another case is replaced too.
+                    ReplaceAt(CursorLoc - 1, Mid(txtMain.Text, CursorLoc, Len(SearchString)), ReplaceWith)
 
                     txtLen = Len(txtMain.Text)
 
@@ -1285,8 +1287,9 @@ Public Class clsRTF
     End Function
 
     Public Sub SetFont(ByRef RTB As RichTextBox, ByVal Fontname As String)
-        ' Keeps the size of the current selection's font.
-        SetFont(RTB, Fontname, RTB.SelectionFont.Size)
+        ' Keeps the size of the current selection's font, or of the box's font when the
+        ' selection spans several fonts.
+        SetFont(RTB, Fontname, If(RTB.SelectionFont, RTB.Font).Size)
     End Sub
 
     Public Sub SetFont(ByRef RTB As RichTextBox, ByVal FontName As String, ByVal FontSize As Single)

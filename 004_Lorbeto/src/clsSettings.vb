@@ -525,8 +525,8 @@ Public Class clsSettings
         On Error Resume Next
         REM Check setting is actually in there
         If isSettingPresent(SettingName) Then
-            REM Remove it
-            slSettings.Remove(SettingName)
+            REM Remove it, by the key without commas that isSettingPresent found
+            slSettings.Remove(Replace(SettingName, ",", ""))
         End If
     End Sub
 

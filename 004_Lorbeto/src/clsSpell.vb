@@ -141,6 +141,7 @@ L1:
         Dim MyText As String
         Dim OldPos As Long
         Dim CharLen As Integer
+        Dim FirstWord As Boolean
 
         On Error GoTo L0
         If DictAvailable = False Then Exit Sub
@@ -159,6 +160,9 @@ L1:
 
         While Pos > 0
             OldPos = Pos
+            ' Only the first word starts at the text's first character, 0-based OldPos - 1; every
+            ' later one starts after its space, at 0-based OldPos.
+            FirstWord = (OldPos = 1)
             ' Starting at Pos + 1 skips the space just found. Runs of spaces yield empty words,
             ' which are skipped.
             Pos = InStr(Pos + 1, MyText, " ", vbTextCompare)
@@ -189,8 +193,8 @@ L1:
 
                 If TempWord <> "" Then
                     If WordOK(TempWord) = False Then
-                        If OldPos = 1 Then
-                            txtMain.SelectionStart = 0
+                        If FirstWord Then
+                            txtMain.SelectionStart = OldPos - 1
                         Else
                             txtMain.SelectionStart = OldPos
                         End If

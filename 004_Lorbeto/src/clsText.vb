@@ -657,6 +657,7 @@ Namespace Lorbeto
             Dim intPos As Integer
             Dim CommandLine As String
             Dim strTemp As System.Text.StringBuilder
+            Dim iChunk As Integer = 0
 
             ReplaceWithinBlocks = True
 
@@ -666,18 +667,21 @@ Namespace Lorbeto
                 arrTemp = Split(RTF, OpenBlock)
                 If arrTemp.Length > 0 Then
                     strTemp = New System.Text.StringBuilder
-                    ' Each chunk follows one OpenBlock, and only its part before the first
-                    ' CloseBlock is changed. The CloseBlock and everything after it are kept as
-                    ' they are. Example: "a[x=1]x" with "[", "]", "x", "y" gives "a[y=1]x".
+                    ' Each chunk after the first follows one OpenBlock, which is put back, and only
+                    ' its part before the first CloseBlock is changed. The CloseBlock and
+                    ' everything after it are kept as they are, and so is the leading chunk.
+                    ' Example: "a[x=1]x" with "[", "]", "x", "y" gives "a[y=1]x".
                     For Each strBlock In arrTemp
-                        If strBlock.Contains(CloseBlock) Then
+                        If iChunk > 0 AndAlso strBlock.Contains(CloseBlock) Then
                             intPos = InStr(strBlock, CloseBlock)
                             CommandLine = Left(strBlock, intPos - 1)
                             strBlock = Mid(strBlock, intPos)
                             CommandLine = Replace(CommandLine, Lookfor, ReplaceWith)
-                            strBlock = OpenBlock & CommandLine & strBlock
+                            strBlock = CommandLine & strBlock
                         End If
+                        If iChunk > 0 Then strTemp.Append(OpenBlock)
                         strTemp.Append(strBlock)
+                        iChunk += 1
                     Next
                     ' RTF is assigned only after every chunk is built. On an exception the
                     ' caller's text is left as it was and False is returned.

@@ -140,26 +140,29 @@ Public Class clsWinsock
             Dim MaxReadTime As Date = Now.Add(New TimeSpan(0, 0, iTimeout))
             Dim TotalBytesRead As Integer = 0
             Dim asenc As New System.Text.ASCIIEncoding
-            Do
-                Try
-                    ' A receive timeout surfaces as an exception here; it is mapped to zero bytes,
-                    ' which ends the loop.
-                    ReadBytes = SRD1.Read(buf, 0, buflen)
-                Catch ex As Exception
-                    'timed-out
-                    ReadBytes = 0
-                End Try
-                If ReadBytes > 0 Then 'Data Found - Get It
-                    ' The ASCII round trip turns every non-ASCII character into "?", and ReadBytes
-                    ' becomes a character count.
-                    Dim b() As Byte = asenc.GetBytes(buf, 0, ReadBytes)
-                    Result = System.Text.Encoding.ASCII.GetString(b, 0, ReadBytes)
-                    sBuffer.Append(Result)
-                    ReadBytes = Result.Length
-                    TotalBytesRead += ReadBytes
-                    RaiseEvent ReadProgress(ReadBytes)
-                End If
-            Loop Until ReadBytes = 0 OrElse Now > MaxReadTime
+            ' The buffer and reader are shared with GetData on the caller's thread.
+            SyncLock sBuffer
+                Do
+                    Try
+                        ' A receive timeout surfaces as an exception here; it is mapped to zero bytes,
+                        ' which ends the loop.
+                        ReadBytes = SRD1.Read(buf, 0, buflen)
+                    Catch ex As Exception
+                        'timed-out
+                        ReadBytes = 0
+                    End Try
+                    If ReadBytes > 0 Then 'Data Found - Get It
+                        ' The ASCII round trip turns every non-ASCII character into "?", and ReadBytes
+                        ' becomes a character count.
+                        Dim b() As Byte = asenc.GetBytes(buf, 0, ReadBytes)
+                        Result = System.Text.Encoding.ASCII.GetString(b, 0, ReadBytes)
+                        sBuffer.Append(Result)
+                        ReadBytes = Result.Length
+                        TotalBytesRead += ReadBytes
+                        RaiseEvent ReadProgress(ReadBytes)
+                    End If
+                Loop Until ReadBytes = 0 OrElse Now > MaxReadTime
+            End SyncLock
             If TotalBytesRead > 0 Then RaiseEvent DataArrival(TotalBytesRead)
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod())
@@ -205,10 +208,13 @@ Public Class clsWinsock
         'This prevents this DLL from locking due to waiting for a response over NetworkStream.read
         If mvarState <> eState.sckOpen Then Exit Sub
         Read() 'this *can* get called without preceding dataarrival event fires in original VB6, but ignore this for this implementation.
-        ' Asking for more than is buffered returns everything buffered.
-        If BytesToRead > sBuffer.Length Then BytesToRead = sBuffer.Length
-        strData = sBuffer.ToString.Substring(0, BytesToRead)
-        sBuffer.Remove(0, BytesToRead)
+        ' Held against a timer tick reading into the buffer on a pool thread meanwhile.
+        SyncLock sBuffer
+            ' Asking for more than is buffered returns everything buffered.
+            If BytesToRead > sBuffer.Length Then BytesToRead = sBuffer.Length
+            strData = sBuffer.ToString.Substring(0, BytesToRead)
+            sBuffer.Remove(0, BytesToRead)
+        End SyncLock
     End Sub
 
     Private Sub Write(ByVal strData As String)

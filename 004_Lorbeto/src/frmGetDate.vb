@@ -200,9 +200,10 @@ Friend Class frmGetDate
 
         Try
             ' DateSerial carries an out-of-range day or month into the next month or year, so
-            ' 31/02/2023 becomes 3 March 2023; only empty or non-numeric text makes CInt throw and
-            ' reject the entry.
+            ' 31/02/2023 would become 3 March 2023; such a date is refused like empty or
+            ' non-numeric text, which makes CInt throw.
             mvarEnteredDate = DateSerial(CInt(TxtYear.Text), CInt(TxtMonth.Text), CInt(txtDay.Text))
+            If mvarEnteredDate.Day <> CInt(txtDay.Text) OrElse mvarEnteredDate.Month <> CInt(TxtMonth.Text) Then Throw New ArgumentOutOfRangeException
             DateOk = True
             Return True
 

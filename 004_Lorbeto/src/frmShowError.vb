@@ -178,8 +178,9 @@ Public Class frmShowError
             End If
 
         Catch ex As Exception
-            ' Exceptions are only logged here, so the user gets no message when one occurs.
+            ' The user is told as when the server refuses the report.
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
+            MsgBox("Unable to submit error report.")
         End Try
 
     End Sub

@@ -325,9 +325,13 @@ L0:
         mUpdateFileURL = UpdateURL
         mDetailsURL = DetailsURL
         mUpdateFilename = DownloadedFilename
+        ' No folder is passed here, so a download goes to the temporary folder.
+        If mSaveToFolder = "" Then mSaveToFolder = IO.Path.GetTempPath
 
         If CheckForUpdate(False, mUpdateFileURL, mDetailsURL, mUpdateFilename, mSaveToFolder, Me.AppVersion, Me.AppName) Then Exit Sub
         Me.BringToFront()
+        ' CheckForUpdate showed the form modeless; it is hidden so it can be shown as a dialog.
+        Me.Hide()
         Me.ShowDialog()
 
         Exit Sub

@@ -104,8 +104,10 @@ Public Class ucColour
             .SolidColorOnly = False
 
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                mvarCurrentColour = Color.FromArgb(.Color.ToArgb)
+                ' The dialog gives an opaque colour, so the current alpha is kept.
+                mvarCurrentColour = Color.FromArgb(mvarCurrentColour.A, .Color)
                 SetScrollBars()
+                RaiseEvent ChangedColour(mvarCurrentColour)
                 DisplaySample()
             End If
         End With
@@ -133,11 +135,12 @@ Public Class ucColour
             HSBlue.Value = iB
             HSGreen.Value = iG
             HSAlpha.Value = iA
-
-            SuppressUpdates = False
         Catch ex As Exception
             ' Entries read "<message> in <method name>".
             colErrors.Add(ex.Message & " in " & System.Reflection.MethodInfo.GetCurrentMethod().Name)
+        Finally
+            ' Cleared even after a failed assignment, so the sliders keep changing the colour.
+            SuppressUpdates = False
         End Try
     End Sub
 
@@ -169,6 +172,7 @@ Public Class ucColour
             ' The reversed sample always uses the current colour and mvarSampleFG, whatever the
             ' mode.
             DS.DrawSample(picSample2, sampleFont, mvarCurrentColour, mvarSampleFG, "Reversed Text")
+            sampleFont.Dispose()
         Catch ex As Exception
             colErrors.Add(ex.Message & " in " & System.Reflection.MethodInfo.GetCurrentMethod().Name)
         End Try

@@ -180,8 +180,9 @@ L0:
         ' The filename is stored before reading, whether or not the read succeeds.
         mvarCurrentFilename = Filename
 
-        cFile.ReadTextAuto(Filename, mvarDBas_xml, True)
-        Me.CreateFromXML(mvarDBas_xml)
+        ' The text read, even none, is parsed; True only when both the read and the parse succeed.
+        Dim mvarReadOK As Boolean = cFile.ReadTextAuto(Filename, mvarDBas_xml, True)
+        Return Me.CreateFromXML(mvarDBas_xml) AndAlso mvarReadOK
     End Function
 
     ' ******************************** Save .xml file
@@ -191,7 +192,7 @@ L0:
         ' When WriteXML reports failure, nothing is written and the stored filename is unchanged.
         If Me.WriteXML(mvarSB) Then
             mvarCurrentFilename = Filename
-            cFile.WriteTextFile(Filename, mvarSB.ToString, True)
+            SaveDB = cFile.WriteTextFile(Filename, mvarSB.ToString, True)
 
         End If
     End Function

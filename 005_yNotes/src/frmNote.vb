@@ -114,8 +114,9 @@ Public Class frmNote
         '
         SaveAndHide()
 
-        ' Cancelling every close means the form is only ever hidden here, never closed.
-        e.Cancel = True
+        ' Cancelling a user's close means the form is only hidden then; a shutdown, logoff or
+        ' program exit still closes it, saved.
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)
 
     End Sub
     Private Sub SaveAndHide()
@@ -129,7 +130,8 @@ Public Class frmNote
     Private Sub frmNote_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Restore last positions of the note
-        If cNote.Left > 0 And cNote.Top > 0 Then
+        ' A new note is at 0, 0; a saved one may sit at the left edge or up to 3 pixels above the top.
+        If cNote.Left <> 0 Or cNote.Top <> 0 Then
             Me.Left = cNote.Left
             Me.Top = cNote.Top
         End If
