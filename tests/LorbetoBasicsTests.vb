@@ -83,6 +83,9 @@ Public Class LorbetoBasicsTests
         Dim sEntities As String = "a &hellip; b &#65;"
         cHtml.HTMLConstToChar(sEntities)
         Assert.Equal("a ... b A", sEntities)
+        Dim sPage As String = "<p>a &lt;b&gt; c</p>"
+        cHtml.HTMLToPlainText(sPage)
+        Assert.Equal("a <b> c", sPage)
         Assert.Equal("pre<a></a>post", cHtml.DeleteFirstTaggedSection("pre<a>x</a>post", "<a>", "</a>", False))
         Assert.Equal("prepost", cHtml.DeleteFirstTaggedSection("pre<a>x</a>post", "<a>", "</a>", True))
         Assert.Equal("<a>y</a>post", cHtml.ReplaceFirstTaggedSection("<a>x</a>post", "<a>", "</a>", "y", False))

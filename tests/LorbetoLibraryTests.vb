@@ -52,6 +52,11 @@ Public Class LorbetoLibraryTests
         cRTF.txtMain.Text = "Abab"
         cRTF.ReplaceAll("ab", "x", False)
         Assert.Equal("xx", cRTF.txtMain.Text)
+        ' Appending goes after the last character, and into an empty box too.
+        cRTF.txtMain.Text = ""
+        cRTF.AppendPlainTextCentered("one")
+        cRTF.AppendRTF("{\rtf1\ansi two}")
+        Assert.Equal("onetwo", cRTF.txtMain.Text)
 
         ' Nested styles add up, through the highlight and alignment passes.
         Dim Box As New RichTextBox With {.Rtf = cRTF.MarkupToRTF("[b]bold [i]both[/i][/b] [h1]lit[/h1]" & vbLf & "[c]centre")}
