@@ -191,7 +191,7 @@ Public Class frmDateRange
                 lblToDate.Text = DateSerial(Now.Year - 1, 12, 31).Date.ToString
 
             ' Months one to six belong to the year that began the previous July. In March, From is
-            ' 1 July of last year; in September, From is 1 July of this year. To is today.
+            ' 1 July of last year; in September, From is 1 July of this year. To keeps today.
             Case 8      ' This Financial Year (1 July-Today)
                 Dim dteTemp As Date
 
@@ -203,7 +203,6 @@ Public Class frmDateRange
                 End If
 
                 lblFromDate.Text = dteTemp.ToString
-                lblToDate.Text = Now.Date.ToString
 
             ' Same split, one year earlier. In September the range is 1 July of last year to 30
             ' June of this year. In March it is 1 July two years back to 30 June of last year.
