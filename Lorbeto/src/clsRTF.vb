@@ -617,10 +617,10 @@ Public Class clsRTF
 
         Dim strText As String
         Dim lngAsc As Integer
-        Dim winblue As Char = Chr(145)
-        Dim winblack As Char = Chr(146)
-        Dim windblue As Char = Chr(147)
-        Dim windblack As Char = Chr(148)
+        Dim LeftSingleQuote As Char = Chr(145)
+        Dim RightSingleQuote As Char = Chr(146)
+        Dim LeftDoubleQuote As Char = Chr(147)
+        Dim RightDoubleQuote As Char = Chr(148)
         Dim blnItalic As Boolean
         Dim blnBold As Boolean
         Dim blnstrike As Boolean
@@ -790,13 +790,13 @@ Public Class clsRTF
                             sbOut.Append("</p>" & vbNewLine)
                             sbOut.Append(strOpenFont)
                         Else
-                            If strNext = winblue Then
+                            If strNext = LeftSingleQuote Then
                                 strNext = "&lsquo;"
-                            ElseIf strNext = windblue Then
+                            ElseIf strNext = LeftDoubleQuote Then
                                 strNext = "&ldquo;"
-                            ElseIf strNext = winblack Then
+                            ElseIf strNext = RightSingleQuote Then
                                 strNext = "&rsquo;"
-                            ElseIf strNext = windblack Then
+                            ElseIf strNext = RightDoubleQuote Then
                                 strNext = "&rdquo;"
                             ElseIf strNext = "<" Then
                                 strNext = "&lt;"
@@ -909,10 +909,10 @@ Public Class clsRTF
                 cText.StripBetweenTags(strMarkup, "<rtf img", " /img>")
                 cText.StripBetweenTags(strMarkup, "<rtf url", " /url>")
 
-                Dim winblue As Char = Chr(145)
-                Dim winblack As Char = Chr(146)
-                Dim windblue As Char = Chr(147)
-                Dim windblack As Char = Chr(148)
+                Dim LeftSingleQuote As Char = Chr(145)
+                Dim RightSingleQuote As Char = Chr(146)
+                Dim LeftDoubleQuote As Char = Chr(147)
+                Dim RightDoubleQuote As Char = Chr(148)
 
 
                 Dim j As Integer
@@ -938,10 +938,10 @@ Public Class clsRTF
 
                     ' These named entities must be set before the loop below, which turns every
                     ' remaining character above code 122 into a numeric reference.
-                    strHtml = Replace(strHtml, winblue, "&lsquo;")
-                    strHtml = Replace(strHtml, windblue, "&ldquo;")
-                    strHtml = Replace(strHtml, winblack, "&rsquo;")
-                    strHtml = Replace(strHtml, windblack, "&rdquo;")
+                    strHtml = Replace(strHtml, LeftSingleQuote, "&lsquo;")
+                    strHtml = Replace(strHtml, LeftDoubleQuote, "&ldquo;")
+                    strHtml = Replace(strHtml, RightSingleQuote, "&rsquo;")
+                    strHtml = Replace(strHtml, RightDoubleQuote, "&rdquo;")
 
                     Dim lngAsc As Integer
                     Dim blnFinished = False
@@ -1336,14 +1336,14 @@ Public Class clsRTF
         'Return=True if the file was changed
         Dim strTempRichText As String = strRichText
 
-        Dim strReplaceTesxt As String
+        Dim strReplaceText As String
 
         ' RTF sizes are in half-points, so 10.5 pt gives "\fs21". Math.Round rounds halves to
         ' even, so 10.25 pt gives "\fs20".
-        strReplaceTesxt = "\fs" & Math.Round(Fontsize * 2, 0)
+        strReplaceText = "\fs" & Math.Round(Fontsize * 2, 0)
 
         ' Every size in the text is set to the same value, so mixed sizes are flattened.
-        strTempRichText = System.Text.RegularExpressions.Regex.Replace(strTempRichText, "\\fs\d+", strReplaceTesxt)
+        strTempRichText = System.Text.RegularExpressions.Regex.Replace(strTempRichText, "\\fs\d+", strReplaceText)
 
         If strTempRichText <> strRichText Then
             strRichText = strTempRichText
