@@ -214,7 +214,7 @@ Public Class clsMath
         fCur = fCur
     End Function
     Public Function fFormat(Value As Object, Decimals As Integer) As String
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         If Decimals > 4 Then Decimals = 4
         ' The template has no grouping, so the only "." in the result is the decimal point. With 2
@@ -223,7 +223,7 @@ Public Class clsMath
         fFormat = Format(Value, sTemplate)
         If cDateSubs.CommaThousandSeparator Then fFormat = Replace(fFormat, ".", ",")
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err, MethodBase.GetCurrentMethod())
         ' After logging, execution resumes at the next statement, so a failed Format can still
         ' return an empty result.

@@ -14,7 +14,7 @@ Public Class clsSpell
     Public Function WordOK(ByVal Word As String) As Boolean
         ' Any error is logged and execution resumes at the next statement. With no Dict folder
         ' cDicts stays Nothing, so every lookup errors and the result stays False.
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         If Initialised = False Then InitDict()
         Dim i As Integer
 
@@ -45,7 +45,7 @@ Public Class clsSpell
             End If
         End If
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err.Description & " (" & CStr(Err.Number) & ")", "WordOK")
         Resume Next
     End Function
@@ -104,7 +104,7 @@ L0:
     Public Sub CleanUpScene(ByRef StringToClean As String)
         Dim TempChar As Integer
         Dim Pos As Long
-        On Error GoTo L1
+        On Error GoTo Err_Handler
 
         If Trim(StringToClean) = "" Then Exit Sub
         ' Byte Pos holds character Pos; slots 0 and Len + 1 are left out of the result.
@@ -126,7 +126,7 @@ L0:
 
         StringToClean = New String(TempArray.Skip(1).Take(Len(StringToClean)).Select(Function(b) Chr(b)).ToArray)
         Exit Sub
-L1:
+Err_Handler:
         cLog.AddAction(Err.Description & " (" & CStr(Err.Number) & ")", "CleanUpScene")
         Resume Next
     End Sub
@@ -143,7 +143,7 @@ L1:
         Dim CharLen As Integer
         Dim FirstWord As Boolean
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         If DictAvailable = False Then Exit Sub
 
         txtMain.SuspendLayout()
@@ -210,7 +210,7 @@ L1:
 
         txtMain.ResumeLayout()
         Exit Sub
-L0:
+Err_Handler:
         cLog.AddAction(Err.Description & " (" & CStr(Err.Number) & ")", "SpellCheck")
         Resume Next
     End Sub

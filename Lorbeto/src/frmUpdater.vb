@@ -73,7 +73,7 @@ Public Class frmUpdater
     ''' </summary>
     Private Sub cmdDownload_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDownload.Click
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         txtDetails.Text = ""
         lblUpdate.Text = ""
 
@@ -86,14 +86,14 @@ Public Class frmUpdater
         End If
         Exit Sub
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
 
     Private Sub cmdDownloadInstall_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDownloadInstall.Click
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         txtDetails.Text = ""
         lblUpdate.Text = ""
 
@@ -106,7 +106,7 @@ L0:
         End If
         Exit Sub
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
@@ -127,7 +127,7 @@ L0:
 
     Private Sub cmdShowDetail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShowDetail.Click
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         If My.Computer.Network.IsAvailable = False Then
             MsgBox("You have to be connected to the internet to use this feature")
@@ -150,18 +150,18 @@ L0:
 
         Exit Sub
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
 
 
     Public Sub StopAll()
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         cInternet.Cancel()
         Me.Hide()
         Exit Sub
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
@@ -174,7 +174,7 @@ L0:
                                    ByVal DetailsURL As String, _
                                     ByVal UpdateFilename As String, _
                                     ByVal SaveToFolder As String, ByVal CurrentVersion As String, ByVal CurrentAppName As String) As Boolean
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         txtDetails.Text = ""
         lblUpdate.Text = ""
 
@@ -302,7 +302,7 @@ L0:
 
         Exit Function
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
 
@@ -317,7 +317,7 @@ L0:
                                     ByVal CurrentVersion As String, ByVal CurrentAppname As String)
 
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         Me.AppVersion = CurrentVersion
         Me.AppName = CurrentAppname
@@ -335,7 +335,7 @@ L0:
         Me.ShowDialog()
 
         Exit Sub
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
@@ -343,7 +343,7 @@ L0:
 
     Private Function ExtractVersionFromAppVer(ByVal DataString As String, ByRef NewMajor As Integer, ByRef NewMajorRevision As Integer, ByRef NewMinor As Integer, ByRef NewMinorRevision As Integer, ByRef RevLetter As String) As Boolean
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         ExtractVersionFromAppVer = False
         Dim vArray() As String
         vArray = Split(DataString, ".")
@@ -358,7 +358,7 @@ L0:
         End If
 
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Function
@@ -412,7 +412,7 @@ L0:
         ' Parse the datastring to extract what we want. Eventually it will return the new version number
         ' and the download path for the prepfiles
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         Dim vArray() As String
         vArray = Split(DataString, vbLf, 3)
@@ -452,18 +452,18 @@ L0:
         End If
 
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
 
     End Function
 
     Private Sub ShowStatus(ByVal Message As String, ByVal AlsoRaise As Boolean)
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         tssStatus.Text = Message
         If AlsoRaise Then RaiseEvent Status(Message)
         Exit Sub
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
@@ -484,7 +484,7 @@ L0:
     End Sub
 
     Public Function NoAutoCheck() As Boolean
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         If cSettings.sGet("UpdateCheckV2AskedAboutAutoUpdates", False) = False Then
             cSettings.sSet("UpdateCheckV2AskedAboutAutoUpdates", True)
@@ -505,14 +505,14 @@ L0:
 
         cmbFrequency.SelectedIndex = CInt(cSettings.sGet("UpdateCheckV2Frequency", 0))
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Function
 
     Public Function DoCheckNow() As Boolean
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         ' return true if a check is required
 
@@ -572,7 +572,7 @@ L0:
         If DoCheckNow Then cLog.AddAction("Check for update enabled now", "", "")
         cmbFrequency.SelectedIndex = CInt(cSettings.sGet("UpdateCheckV2Frequency", 0))
         Exit Function
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Function
@@ -599,7 +599,7 @@ L0:
     End Sub
 
     Private Sub RaiseInstallEvent()
-        On Error GoTo L0
+        On Error GoTo Err_Handler
         Me.Hide()
         Application.DoEvents()
         RaiseEvent InstallFile(Me.mSaveToFolder, Me.mUpdateFilename)
@@ -609,7 +609,7 @@ L0:
             IO.Path.Combine(Me.mSaveToFolder, Me.mUpdateFilename))
         Exit Sub
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
 
@@ -650,7 +650,7 @@ L0:
 
 
     Private Sub FillCombo()
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         cmbFrequency.Items.Clear()
         cmbFrequency.Items.Add("Never")
@@ -659,7 +659,7 @@ L0:
         cmbFrequency.Items.Add("Weekly")
         cmbFrequency.Items.Add("Monthly")
         Exit Sub
-L0:
+Err_Handler:
         cLog.AddAction(Err, Reflection.MethodBase.GetCurrentMethod)
         Resume Next
     End Sub
