@@ -143,7 +143,6 @@ Public Class clsMath
         Catch ex As Exception
 
         End Try
-        Percentage = Percentage
     End Function
     Public Function Percentage(FirstFig As Integer, SecondFig As Integer) As Double
         Percentage = 0
@@ -164,7 +163,6 @@ Public Class clsMath
         Catch ex As Exception
 
         End Try
-        Percentage = Percentage
     End Function
     ''' <summary>
     ''' The argument order is the reverse of Percentage: SecondFig as a percent of FirstFig, so
@@ -181,7 +179,6 @@ Public Class clsMath
         Catch ex As Exception
 
         End Try
-        RealPercent = RealPercent
     End Function
     Public Function RealPercent(FirstFig As Double, SecondFig As Double) As Double
         RealPercent = 0
@@ -194,7 +191,6 @@ Public Class clsMath
         Catch ex As Exception
 
         End Try
-        RealPercent = RealPercent
     End Function
     Public Function fCur(Value As String) As Double
         fCur = 0
@@ -211,7 +207,6 @@ Public Class clsMath
         Catch ex As Exception
 
         End Try
-        fCur = fCur
     End Function
     Public Function fFormat(Value As Object, Decimals As Integer) As String
         On Error GoTo Err_Handler
