@@ -77,8 +77,7 @@ Err_Handler:
             cDicts(5).LoadDict(IO.Path.Combine(DictPath, "6of12.txt"))
             cDicts(6).LoadDict(IO.Path.Combine(DictPath, "3esl.txt"))
 
-            ' The upper bound matches LastDict.
-            For i = 1 To 6 'Ignore Custom Dict
+            For i = 1 To LastDict 'Ignore Custom Dict
                 If cDicts(i).Available Then InitDict = True : Exit For
             Next
 

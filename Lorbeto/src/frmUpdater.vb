@@ -5,7 +5,6 @@ Imports System.ComponentModel
 Imports System.Reflection
 Imports SJXmlP
 Imports System
-Imports LoggingP
 
 Namespace Lorbeto
 ''' <summary>
