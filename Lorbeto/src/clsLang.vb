@@ -131,8 +131,8 @@ Public Class clsLang
             For Each cControl As Control In aForm.Controls
                 TranslateSubControls(cControl)
             Next
-            If aForm.Menu IsNot Nothing Then TranslateMenu(CType(aForm.Menu, MainMenu))
-            If aForm.MainMenuStrip IsNot Nothing Then TranslateMenu(CType(aForm.MainMenuStrip, MenuStrip))
+            If aForm.Menu IsNot Nothing Then TranslateMenu(aForm.Menu)
+            If aForm.MainMenuStrip IsNot Nothing Then TranslateMenu(aForm.MainMenuStrip)
             If aForm.ContextMenuStrip IsNot Nothing Then TranslateMenu(aForm.ContextMenuStrip)
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -174,7 +174,7 @@ Public Class clsLang
 
             ' translate any ctx menu
             Try
-                If aControl.ContextMenuStrip IsNot Nothing Then TranslateMenu(CType(aControl.ContextMenuStrip, ContextMenuStrip))
+                If aControl.ContextMenuStrip IsNot Nothing Then TranslateMenu(aControl.ContextMenuStrip)
             Catch ex As Exception
 
             End Try
@@ -246,7 +246,7 @@ Public Class clsLang
     Public Sub SetLanguage(ByVal LanguageName As String)
         For LangNum As Integer = 1 To LanguageCount
             If CStr(colLanguages.Item(LangNum)) = LanguageName Then
-                SetLanguage(CInt(LangNum))
+                SetLanguage(LangNum)
                 Exit For
             End If
         Next
@@ -575,9 +575,9 @@ Public Class clsLang
 
             AForm.Tag = "force translation and load"
             AForm.Controls.Add(New TextBox) ' another hack to prevent clip all control text
-            If AForm.Menu IsNot Nothing Then MenuToTemplate(CType(AForm.Menu, MainMenu), colStrings)
-            If AForm.MainMenuStrip IsNot Nothing Then MenuToTemplate(CType(AForm.MainMenuStrip, MenuStrip), colStrings)
-            If AForm.ContextMenuStrip IsNot Nothing Then ContextMenuToTemplate(CType(AForm.ContextMenuStrip, ContextMenuStrip), colStrings)
+            If AForm.Menu IsNot Nothing Then MenuToTemplate(AForm.Menu, colStrings)
+            If AForm.MainMenuStrip IsNot Nothing Then MenuToTemplate(AForm.MainMenuStrip, colStrings)
+            If AForm.ContextMenuStrip IsNot Nothing Then ContextMenuToTemplate(AForm.ContextMenuStrip, colStrings)
             For Each cControl As Control In AForm.Controls
                 Try
                     SubcontrolsToTemplate(cControl, colStrings)
