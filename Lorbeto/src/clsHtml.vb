@@ -99,16 +99,12 @@ Public Class clsHtml
         StringToStrip = HttpUtility.HtmlEncode(StringToStrip)
     End Sub
     Function ConvertHTMLToChar(ByVal StringToStrip As String) As String
-        Dim tStr As String
         ' handy wrapper
-        tStr = HttpUtility.HtmlDecode(StringToStrip)
-        Return tStr
+        Return HttpUtility.HtmlDecode(StringToStrip)
     End Function
     Function ConvertCharToHTML(ByRef StringToStrip As String) As String
-        Dim tStr As String
         ' handy wrapper
-        tStr = HttpUtility.HtmlEncode(StringToStrip)
-        Return tStr
+        Return HttpUtility.HtmlEncode(StringToStrip)
     End Function
     Sub HTMLConstToChar(ByRef StringToStrip As String)
         Dim tStr As String
@@ -169,18 +165,14 @@ Public Class clsHtml
     Public ReadOnly Property EndParaCRLF() As String
         ' legacy shortcut
         Get
-            Dim tStr As String
-            tStr = vbCrLf & vbCrLf
-            Return tStr
+            Return vbCrLf & vbCrLf
         End Get
 
     End Property
     Public ReadOnly Property EndParaCR() As String
         ' legacy shortcut
         Get
-            Dim tStr As String
-            tStr = vbCr & vbCr
-            Return tStr
+            Return vbCr & vbCr
         End Get
 
     End Property
@@ -370,21 +362,17 @@ Public Class clsHtml
     Private Function EncodeAngleBrackets(ByVal StringToEncode As String) As String
         ' return string with angle brackets encoded to placeholders
         ' alternative to encoding to html hex codes
-        Dim tempStr As String
         If StringToEncode Is Nothing Then Return ""
         ' DecodeAngleBrackets reverses this exactly only when the input did not already contain
         ' the placeholder strings.
-        tempStr = StringToEncode.Replace("<", "&l*t;").Replace(">", "&g*t;")
-        Return tempStr
+        Return StringToEncode.Replace("<", "&l*t;").Replace(">", "&g*t;")
     End Function
 
     Private Function DecodeAngleBrackets(ByVal StringToDecode As String) As String
 
         ' translate placeholders in a string back into angle brackets
-        Dim tempStr As String
         If StringToDecode Is Nothing Then Return ""
-        tempStr = StringToDecode.Replace("&l*t;", "<").Replace("&g*t;", ">")
-        Return tempStr
+        Return StringToDecode.Replace("&l*t;", "<").Replace("&g*t;", ">")
     End Function
     Sub CutOffNull(ByRef StringToCut As String)
         ' finds a Visual Basic Null (value of 0) and reduces string to it
@@ -587,11 +575,9 @@ EncodeBase64ByteErr:
     Function EncloseColour(ByVal Colour As Drawing.Color, ByVal StartTag As String, ByVal EndTag As String) As String
         ' takes the supplied color, converts it to unique integer format and returns it
         ' with the parameter start and end tags
-        Dim tint As Integer
         ' ToArgb includes alpha, so opaque colours are negative. Example: opaque red gives -65536,
         ' and the result is StartTag & "-65536" & EndTag.
-        tint = Colour.ToArgb
-        Return StartTag + tint.ToString() + EndTag
+        Return StartTag + Colour.ToArgb.ToString() + EndTag
     End Function
 
     Function ExtractColour(ByVal strData As String, ByVal StartTag As String, ByVal EndTag As String) As Drawing.Color

@@ -51,8 +51,7 @@ Public Class clsSettings
 
             Dim sSettingsFolder As String = cFindSettingsFolder.FindSettingsFolder("settings.ini", False)
 
-            Dim sSettingsFile As String = System.IO.Path.Combine(sSettingsFolder, "settings.ini")
-            Return sSettingsFile
+            Return System.IO.Path.Combine(sSettingsFolder, "settings.ini")
         End Get
     End Property
 
@@ -60,8 +59,7 @@ Public Class clsSettings
         Get
             Dim cFindSettingsFolder As New clsFindSettingsFolder(cLog)
 
-            Dim sSettingsFile As String = System.IO.Path.Combine(cFindSettingsFolder.FindSettingsFolder(SuggestedFilename, False), SuggestedFilename)
-            Return sSettingsFile
+            Return System.IO.Path.Combine(cFindSettingsFolder.FindSettingsFolder(SuggestedFilename, False), SuggestedFilename)
         End Get
     End Property
 
@@ -119,9 +117,7 @@ Public Class clsSettings
     End Sub
 
     Function ReadList(ByVal SettingTitle As String) As String
-        Dim s As String
-        s = Replace(sGet(SettingTitle, ""), "^m^p", vbCrLf)
-        Return s
+        Return Replace(sGet(SettingTitle, ""), "^m^p", vbCrLf)
     End Function
 
     Sub sSet(ByVal SettingTitle As String, ByVal SettingValue As Object)

@@ -30,35 +30,29 @@ Namespace Lorbeto
         End Function
 
         Public Function ToUpper(ByVal strSrc As String) As String
-            Dim strReturn As String = strSrc.ToUpper
-            Return strReturn
+            Return strSrc.ToUpper
         End Function
 
         Public Function ToLower(ByVal strSrc As String) As String
-            Dim strReturn As String = strSrc.ToLower
-            Return strReturn
+            Return strSrc.ToLower
         End Function
 
         Public Function AddDoubleQuotes(ByVal BareString As String) As String
-            Dim ReturnString As String = DblQuote & BareString & DblQuote
-            Return ReturnString
+            Return DblQuote & BareString & DblQuote
         End Function
 
         Public Function AddQuotes(ByVal BareString As String) As String
-            Dim ReturnString As String = DblQuote & BareString & DblQuote
-            Return ReturnString
+            Return DblQuote & BareString & DblQuote
         End Function
 
         Public Function RemoveQuotes(ByVal StringWithQuotes As String) As String
             ' Removes every double quote, including ones inside the text. StripDblQuotes removes
             ' only one at each end.
-            Dim ReturnString As String = Replace(StringWithQuotes, DblQuote, "")
-            Return ReturnString
+            Return Replace(StringWithQuotes, DblQuote, "")
         End Function
 
         Public Function AddSingleQuotes(ByVal BareString As String) As String
-            Dim ReturnString As String = "'" & BareString & "'"
-            Return ReturnString
+            Return "'" & BareString & "'"
         End Function
 
         Public Sub HighlightText(ByRef TextControl As System.Windows.Forms.TextBox)
@@ -575,8 +569,7 @@ Namespace Lorbeto
         End Function
 
         Public Function TextStringToArray(ByVal strText As String, ByVal Delimiter As String) As String()
-            Dim arrReturn() As String = Split(strText, Delimiter)
-            Return arrReturn
+            Return Split(strText, Delimiter)
         End Function
 
         Public Function CRLF2CR(ByVal strText As String) As String

@@ -41,8 +41,7 @@ Public Class clsWww
   End Sub
 
   Public Function CombineAndCleanURL(ByVal URLToClean As String) As String
-    Dim strClean As String = Replace(Replace(Replace(Replace(URLToClean, vbCr, ""), vbLf, ""), Chr(9), ""), " ", "")
-    Return strClean
+    Return Replace(Replace(Replace(Replace(URLToClean, vbCr, ""), vbLf, ""), Chr(9), ""), " ", "")
   End Function
 
   Public Sub ShowWhyFree()
