@@ -281,12 +281,12 @@ Public Class clsProgress
         ' A Static local in an instance method keeps one value per clsProgress object, so the
         ' throttle is shared by every picture box drawn through the same instance. It holds the
         ' Timer reading, in seconds since midnight, before which unforced calls are skipped.
-        Static i As Single
+        Static NextDraw As Single
 
         ' The stored time starts at 0, so the first call always draws. This check sits outside the
         ' Try, and a skipped call neither draws nor moves the window. A Timer below the window's
         ' start has passed midnight, and draws.
-        If ForceShow = False And (DateAndTime.Timer < i) And (DateAndTime.Timer >= i - 0.15) Then Exit Sub
+        If ForceShow = False And (DateAndTime.Timer < NextDraw) And (DateAndTime.Timer >= NextDraw - 0.15) Then Exit Sub
 
         ' The window is restarted before drawing, so even a draw that fails delays the next
         ' unforced call.
@@ -305,7 +305,7 @@ Public Class clsProgress
             '    because the flickering is quite annoying, 200 milliseconds
             '    is smoother, but still not perfect.
             '--------------------------------------------------------------
-            i = DateAndTime.Timer + 0.15
+            NextDraw = DateAndTime.Timer + 0.15
 
             '---------------------------------------------
             '  CALCULATE RATIO OF CURRENT TO MAX.
