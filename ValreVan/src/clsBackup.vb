@@ -10,7 +10,7 @@ Public Class clsBackup
     End Property
 
     Public Function BackupToZip(ByVal SourceFilesWithPaths As Collection, ByVal ZipFilename As String) As Boolean
-        Dim zz As New clsZip
+        Dim cZip As New clsZip
         Dim ctr As Integer
         Dim RootFolder As String
         Dim iResult As Integer = 1
@@ -21,14 +21,14 @@ Public Class clsBackup
         If SourceFilesWithPaths.Count = 0 Then Exit Function
         BackupToZip = False
         RootFolder = clsShared.cFile.PathOnly(SourceFilesWithPaths.Item(1))
-        zz.Setup()
-        zz.RootDirectory = RootFolder
-        zz.ZipFilename = ZipFilename
+        cZip.Setup()
+        cZip.RootDirectory = RootFolder
+        cZip.ZipFilename = ZipFilename
         For ctr = 1 To SourceFilesWithPaths.Count
-            zz.AddSingleFile(SourceFilesWithPaths.Item(ctr))
+            cZip.AddSingleFile(SourceFilesWithPaths.Item(ctr))
         Next
         ' A result of 0 means success. Only then is LatestBackupFile updated.
-        iResult = zz.MakeZipFile()
+        iResult = cZip.MakeZipFile()
         If iResult = 0 Then
             BackupToZip = True
             mvarLatestBackupFile = ZipFilename

@@ -129,11 +129,11 @@ Public Class clsUnZip
     End Sub
 
     Private Sub LoadFileList()
-        Dim zipEached As Zip.ZipEntry
-        Dim zCol As Zip.ZipFile
+        Dim zEntry As Zip.ZipEntry
+        Dim zFile As Zip.ZipFile
 
         Try
-            zCol = New Zip.ZipFile(mZipFile)
+            zFile = New Zip.ZipFile(mZipFile)
         Catch ex As Exception
             clsShared.cLog.AddAction(ex, Reflection.MethodInfo.GetCurrentMethod)
             Exit Sub
@@ -145,14 +145,14 @@ Public Class clsUnZip
             sErr.AddError("Encryption in zipfiles not supported")
         Else
             'Loop around zips
-            For Each zipEached In zCol
-                mZipFiles.Add(zipEached)
-                If zipEached.IsFile Then
-                    mFileNames.Add(zipEached.ToString())
+            For Each zEntry In zFile
+                mZipFiles.Add(zEntry)
+                If zEntry.IsFile Then
+                    mFileNames.Add(zEntry.ToString())
                 End If
             Next
         End If
-        zCol.Close()
+        zFile.Close()
 
     End Sub
 

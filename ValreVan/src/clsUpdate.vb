@@ -2,7 +2,7 @@ Imports ICSharpCode.SharpZipLib
 Imports LorreNex
 
 Public Class clsUpdate
-    Private ZipFileO As Zip.ZipFile
+    Private zFile As Zip.ZipFile
     Private ZipOpen As Boolean
     Public Event UpdateProgress(ByVal Current As Integer, ByVal TotalToZip As Integer)
     Public Event Message(ByVal Statusstring As String)
@@ -12,13 +12,13 @@ Public Class clsUpdate
     ''' </summary>
     Public Function OpenZip(ByVal ZipfileWithPath As String) As Boolean
         ' Cleared first, so a closed object from an earlier call does not count as open.
-        ZipFileO = Nothing
+        zFile = Nothing
         Try
-            ZipFileO = New Zip.ZipFile(ZipfileWithPath)
+            zFile = New Zip.ZipFile(ZipfileWithPath)
         Catch ex As Exception
             clsShared.cLog.AddAction(ex, Reflection.MethodInfo.GetCurrentMethod)
         End Try
-        If Not ZipFileO Is Nothing Then
+        If Not zFile Is Nothing Then
             OpenZip = True
             ZipOpen = True
         End If
@@ -30,12 +30,12 @@ Public Class clsUpdate
         Try
             Dim sPath As String = clsShared.cFile.PathOnly(FileToUpdate)
             ' The transform strips the file's own folder, so C:\data\a.txt is stored as a.txt.
-            ZipFileO.NameTransform = New Zip.ZipNameTransform(sPath)
+            zFile.NameTransform = New Zip.ZipNameTransform(sPath)
             ' Each call is a separate BeginUpdate/CommitUpdate pair, so the archive is rewritten
             ' once per file.
-            ZipFileO.BeginUpdate()
-            ZipFileO.Add(FileToUpdate)
-            ZipFileO.CommitUpdate()
+            zFile.BeginUpdate()
+            zFile.Add(FileToUpdate)
+            zFile.CommitUpdate()
             AddOrUpdateFile = True
         Catch ex As Exception
             clsShared.cLog.AddAction(ex, Reflection.MethodInfo.GetCurrentMethod)
@@ -46,7 +46,7 @@ Public Class clsUpdate
         Dim ctr As Integer
         Dim FileEach As String
         Dim iCount As Integer
-        Dim zz As clsZip
+        Dim cZip As clsZip
         'Open zipfile here
 
         AddOrUpdateMultipleFiles = False
@@ -56,12 +56,12 @@ Public Class clsUpdate
             ' If the archive cannot be opened, it is created holding the first file and then
             ' reopened. The loop below adds that file again.
             If OpenZip(ZipFile) = False Then
-                zz = New clsZip
-                zz.Setup()
-                zz.ZipFilename = ZipFile
-                zz.RootDirectory = RootFolder
-                zz.AddSingleFile(FileCol(1))
-                zz.MakeZipFile()
+                cZip = New clsZip
+                cZip.Setup()
+                cZip.ZipFilename = ZipFile
+                cZip.RootDirectory = RootFolder
+                cZip.AddSingleFile(FileCol(1))
+                cZip.MakeZipFile()
                 If OpenZip(ZipFile) = False Then Return False
             End If
         Catch ex As Exception
@@ -73,17 +73,17 @@ Public Class clsUpdate
             If iCount > 0 Then
                 ' Collection items are taken relative to RootFolder: with RootFolder C:\src, the
                 ' item sub\a.txt becomes the entry sub/a.txt.
-                ZipFileO.NameTransform = New Zip.ZipNameTransform(RootFolder)
-                ZipFileO.BeginUpdate()
+                zFile.NameTransform = New Zip.ZipNameTransform(RootFolder)
+                zFile.BeginUpdate()
                 For Each FileEach In FileCol
                     ctr += 1
-                    ZipFileO.Add(System.IO.Path.Combine(RootFolder, FileEach))
+                    zFile.Add(System.IO.Path.Combine(RootFolder, FileEach))
                     ' Progress is raised as each file is queued. The archive is only written at
                     ' CommitUpdate, so progress reaches the total before any data is written.
                     RaiseEvent UpdateProgress(ctr, iCount)
                 Next
                 RaiseEvent Message("Committing Zip changes")
-                ZipFileO.CommitUpdate()
+                zFile.CommitUpdate()
                 RaiseEvent Message("Zip operation complete")
             End If
             AddOrUpdateMultipleFiles = True
@@ -99,7 +99,7 @@ Public Class clsUpdate
         CloseZip = False
         If ZipOpen = False Then Exit Function
         Try
-            ZipFileO.Close()
+            zFile.Close()
             CloseZip = True
         Catch ex As Exception
             clsShared.cLog.AddAction(ex, Reflection.MethodInfo.GetCurrentMethod)

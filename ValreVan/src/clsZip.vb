@@ -1,4 +1,4 @@
-Imports System.Io
+Imports System.IO
 Imports ICSharpCode.SharpZipLib.Zip
 Imports ICSharpCode.SharpZipLib.Core
 Imports System.Reflection
