@@ -186,8 +186,8 @@ Public Class clsUnZip
             Next
         End If
 
-        ' Converts to True, so ProcessFile always reports success.
-        Return 1
+        ' ProcessFile always reports success.
+        Return True
     End Function
 
     Private Function ExtractAll(ByVal strDest As String) As Boolean
@@ -209,7 +209,7 @@ Public Class clsUnZip
     Private Function ProcessAll(ByVal strDest As String, ByVal ZIPMode As Integer) As Boolean
         Dim ZipIn As New Zip.FastZip
         If ZIPMode = ZIP_EXTRACT Then
-            ZipIn.ExtractZip(mZipFile, strDest, CStr(1))
+            ZipIn.ExtractZip(mZipFile, strDest, "1")
             ProcessAll = True
         Else
             sErr.AddError("Testing files within zip not yet supported.")
