@@ -73,11 +73,11 @@ Public Class clsItem
             sb.AppendLine(vbTab & OpenTag)
             sb.Append(MyBase.BaseDataAsXML)
 
-            sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Left, Long), "<LEFT>", "</LEFT>"))
-            sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Top, Long), "<TOP>", "</TOP>"))
+            sb.Append(vbTab & cHtml.EncloseInt(Me.Left, "<LEFT>", "</LEFT>"))
+            sb.Append(vbTab & cHtml.EncloseInt(Me.Top, "<TOP>", "</TOP>"))
             ' HEIGHT is the expanded height: the current Height, or FullHeight when collapsed.
-            sb.Append(vbTab & cHtml.EncloseInt(CType(If(Me.Height > 50, Me.Height, Me.FullHeight), Long), "<HEIGHT>", "</HEIGHT>"))
-            sb.Append(vbTab & cHtml.EncloseInt(CType(Me.Width, Long), "<WIDTH>", "</WIDTH>"))
+            sb.Append(vbTab & cHtml.EncloseInt(If(Me.Height > 50, Me.Height, Me.FullHeight), "<HEIGHT>", "</HEIGHT>"))
+            sb.Append(vbTab & cHtml.EncloseInt(Me.Width, "<WIDTH>", "</WIDTH>"))
 
             sb.AppendLine(vbTab & CloseTag)
             str = sb.ToString
