@@ -68,7 +68,7 @@ Public Class clsItems
 
         ' Any runtime error is logged and returns False. Items added before the error stay in the
         ' collection.
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         ' Clearing first makes a load replace the contents rather than append to them.
         MyBase.Clear()
@@ -102,7 +102,7 @@ Public Class clsItems
         Erase mvarItemXmlArr
         Return mvarOK
 
-L0:
+Err_Handler:
         cLog.AddAction(Err, System.Reflection.MethodBase.GetCurrentMethod)
         Return False
     End Function
@@ -114,7 +114,7 @@ L0:
         Dim mvarNextItem As clsItem
         Dim mvarOK As Boolean = True
 
-        On Error GoTo L0
+        On Error GoTo Err_Handler
 
         SBP.AppendLine(vbTab & OpenGroupTag)
 
@@ -128,7 +128,7 @@ L0:
         Return mvarOK
 
 ' Resume Next keeps writing the remaining XML after an error, and the return value becomes False.
-L0:
+Err_Handler:
         mvarOK = False
         cLog.AddAction(Err, System.Reflection.MethodBase.GetCurrentMethod)
         Resume Next
@@ -176,13 +176,13 @@ L0:
 
     ' ******************************** Load .xml file
     Public Function LoadDB(ByVal Filename As String) As Boolean
-        Dim mvarDBas_xml As String = ""
+        Dim strXML As String = ""
         ' The filename is stored before reading, whether or not the read succeeds.
         mvarCurrentFilename = Filename
 
         ' The text read, even none, is parsed; True only when both the read and the parse succeed.
-        Dim mvarReadOK As Boolean = cFile.ReadTextAuto(Filename, mvarDBas_xml, True)
-        Return Me.CreateFromXML(mvarDBas_xml) AndAlso mvarReadOK
+        Dim mvarReadOK As Boolean = cFile.ReadTextAuto(Filename, strXML, True)
+        Return Me.CreateFromXML(strXML) AndAlso mvarReadOK
     End Function
 
     ' ******************************** Save .xml file
