@@ -336,6 +336,20 @@ Public Class LorbetoLibraryTests
         cLog.WriteActionsToLog()
         Assert.Contains("[clsSounds.PlayWavAndWait]", IO.File.ReadAllText(IO.Path.Combine(sFolder, "log.txt")))
         Assert.Equal(IO.Path.Combine(sFolder, "help.htm"), OpenedBy(Sub() Call New clsHelp(cLog).ShowHelpFile(sFolder, "help.htm")))
+        ' Work posted between two calls in a row waits for the next call, 350 ms later.
+        Dim Poster As New Form, iRuns As Integer, Delays As New clsDelay
+        Assert.NotEqual(IntPtr.Zero, Poster.Handle)
+        For Each RegularDoEvents As Action In New Action() {AddressOf Delays.RegularDoEvents, AddressOf cDelay.RegularDoEvents}
+            For iPair As Integer = 1 To 4
+                Threading.Thread.Sleep(350)
+                RegularDoEvents()
+                Dim iRan As Integer = iRuns
+                Poster.BeginInvoke(Sub() iRuns += 1)
+                RegularDoEvents()
+                Assert.Equal(iRan, iRuns)
+            Next
+        Next
+        Poster.Dispose()
     End Sub
 
 End Class

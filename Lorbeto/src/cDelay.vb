@@ -48,9 +48,9 @@ Public Class cDelay
   Public Shared Sub RegularDoEvents()
     Static LastDoEvents As Single
     ' Timer counts seconds since midnight. The Static variable is shared by all callers and holds
-    ' the earliest time the next DoEvents may run; a Timer below the last run's time has passed
-    ' midnight and runs it too.
-    If DateAndTime.Timer > LastDoEvents Or DateAndTime.Timer < LastDoEvents - 0.3 Then Application.DoEvents() : LastDoEvents = DateAndTime.Timer + 0.3
+    ' the earliest time the next DoEvents may run, rounded to a few ms as a Single; a Timer more
+    ' than a second below it has passed midnight, when Timer starts again at 0, and runs it too.
+    If DateAndTime.Timer > LastDoEvents Or DateAndTime.Timer < LastDoEvents - 1 Then Application.DoEvents() : LastDoEvents = DateAndTime.Timer + 0.3
   End Sub
 
   Public Shared Sub DoEvents()

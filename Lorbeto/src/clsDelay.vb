@@ -39,8 +39,9 @@ Public Class clsDelay
     Private sLastEventTime As Single
 
     Public Sub RegularDoEvents()
-        ' A Timer below the last run's time has passed midnight, when Timer starts again at 0.
-        If (DateAndTime.Timer > sLastEventTime) Or (DateAndTime.Timer < sLastEventTime - 0.3) Then
+        ' A Timer more than a second below the stored time (a Single, rounded to a few ms) has
+        ' passed midnight, when Timer starts again at 0.
+        If (DateAndTime.Timer > sLastEventTime) Or (DateAndTime.Timer < sLastEventTime - 1) Then
             Application.DoEvents()
             ' Message processing then runs at most once every 0.3 s.
             sLastEventTime = CSng(DateAndTime.Timer + 0.3)

@@ -284,9 +284,9 @@ Public Class clsProgress
         Static NextDraw As Single
 
         ' The stored time starts at 0, so the first call always draws. This check sits outside the
-        ' Try, and a skipped call neither draws nor moves the window. A Timer below the window's
-        ' start has passed midnight, and draws.
-        If ForceShow = False And (DateAndTime.Timer < NextDraw) And (DateAndTime.Timer >= NextDraw - 0.15) Then Exit Sub
+        ' Try, and a skipped call neither draws nor moves the window. A Timer more than a second
+        ' below the stored time (a Single, rounded to a few ms) has passed midnight, and draws.
+        If ForceShow = False And (DateAndTime.Timer < NextDraw) And (DateAndTime.Timer >= NextDraw - 1) Then Exit Sub
 
         ' The window is restarted before drawing, so even a draw that fails delays the next
         ' unforced call.
